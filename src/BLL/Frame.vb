@@ -240,8 +240,8 @@ Public Class Frame
             arrImagePaths.Add(overlayImgePath)
         Next
 
-        Dim sbInputs As New Text.StringBuilder()
-        Dim sbFilters As New Text.StringBuilder()
+        Dim sbInputs As New System.Text.StringBuilder()
+        Dim sbFilters As New System.Text.StringBuilder()
         Dim sOutput As String = $"-c:v libx264 {Utilities.Quote(outputVideoPath)}"
 
         ' background image input

@@ -103,7 +103,7 @@ Public Class Video
         Dim originalMat As New Mat()
 
         ' Try to read the video frame
-        _capture.[Set](CaptureProperty.PosFrames, intFrameNumber)
+        _capture.[Set](VideoCaptureProperties.PosFrames, intFrameNumber)
         _capture.Read(originalMat)
 
         ' If we are on grey scale mode, convert
@@ -124,7 +124,7 @@ Public Class Video
         Dim vidCapture = New VideoCapture()
         vidCapture.Open(strVideoPath)
 
-        vidCapture.[Set](CaptureProperty.PosFrames, intFrameNumber)
+        vidCapture.[Set](VideoCaptureProperties.PosFrames, intFrameNumber)
         vidCapture.Read(originalMat)
         Return Utilities.MatToBitmap(originalMat)
     End Function

@@ -122,7 +122,7 @@ Public Class ShapeLine
     Private Sub DrawAnchorPoints(g As Graphics)
         Dim b As New SolidBrush(Color.Blue)
         Dim p As New Pen(My.Settings.U_ANCHOR_POINT_COLOR, My.Settings.U_ANCHOR_POINT_BORDER_THICKNESS)
-        For Each anchor In _anchor
+        For Each anchor As Anchor In _anchor
             g.FillRectangle(b, anchor.objRectangle)
             g.DrawRectangle(p, anchor.objRectangle)
         Next
@@ -138,7 +138,7 @@ Public Class ShapeLine
     End Function
 
     Public Overrides Function GetActiveAnchorPoint(point As Point) As Anchor
-        For Each anchor In _anchor
+        For Each anchor As Anchor In _anchor
             ' The start handle is added first, so it wins where the two handles overlap. With no
             ' hit, a None anchor with an empty rectangle is returned.
             If anchor.objRectangle.Contains(point) Then
