@@ -233,10 +233,8 @@ Public Class FormNetworkProperties
             TrkConnectionOpacity.Value = _objNetwork.ConnectionOpacity
             TrkConnectionThickness.Value = _objNetwork.ConnectionThickness
             CmbConnectionStyle.Text = GetEnumDescription(_objNetwork.ConnectionStyle)
-            If (_objNetwork.FromSec >= _objNetwork.ToSec) Then
-                TxtStartTime.Text = _objNetwork.FromSec
-                TxtEndTime.Text = _objNetwork.ToSec
-            End If
+            TxtStartTime.Text = _objNetwork.FromSec
+            TxtEndTime.Text = _objNetwork.ToSec
         End If
     End Sub
     '===================================================

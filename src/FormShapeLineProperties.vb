@@ -172,7 +172,7 @@ Public Class FormShapeLineProperties
 
     Private Sub BtnBorderColor_Click(sender As Object, e As EventArgs) Handles BtnBorderColor.Click
         Dim colorDlg = New ColorDialog()
-        If colorDlg.ShowDialog() Then
+        If colorDlg.ShowDialog() = DialogResult.OK Then
             _borderColor = colorDlg.Color
             BtnBorderColor.BackColor = _borderColor
             Preview()

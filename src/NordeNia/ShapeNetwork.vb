@@ -482,8 +482,9 @@ Public Class ShapeNetwork
 
     Public Overrides Function Clone() As Object
         ' Nodes and Connections are assigned by reference, so the clone and the original share the
-        ' same lists and node objects. The constructor gives the clone a new id.
+        ' same lists and node objects. The clone keeps the id, which the shared nodes hold as ParentId.
         Dim newClone As New ShapeNetwork(_fillColor, _fillOpacity, _borderColor, _borderThickness, _borderOpacity, _borderDashStyle, _connectionThickness, _connectionColor, _connectionOpacity, _connectionStyle) With {
+            .Id = _id,
             .Nodes = _nodes,
             .Connections = _connections,
             .FromSec = FromSec,

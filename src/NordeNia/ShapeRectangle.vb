@@ -358,6 +358,7 @@ Public Class ShapeRectangle : Inherits ShapeBase
             ' axis-aligned rectangle.
             _size = CalculateSize()
             SetNewPoints(New Rectangle(_ptTopLeft, _size))
+            CalculateCenterPoint()
             SetAnchorPoints(g)
         End If
 
@@ -405,7 +406,7 @@ Public Class ShapeRectangle : Inherits ShapeBase
                     Me._ptCenter = Utilities.ParsePoint(strValue)
                 Case "PtTopRight"
                     Me._ptTopRight = Utilities.ParsePoint(strValue)
-                Case "ptBottomLeft"
+                Case "PtBottomLeft"
                     Me._ptBottomLeft = Utilities.ParsePoint(strValue)
                 Case "PtBottomRight"
                     Me._ptBottomRight = Utilities.ParsePoint(strValue)

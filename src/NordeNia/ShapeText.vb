@@ -599,8 +599,8 @@ Public Class ShapeText
 #Region "Code Maintenance and Utilities"
 
     ''' <summary>
-    ''' The clone gets a new id from the constructor and the constructor's 0–5 second range, not
-    ''' this shape's FromSec and ToSec.
+    ''' The clone gets a new id from the constructor, and this shape's FromSec, ToSec and
+    ''' BorderOpacity.
     ''' </summary>
     Public Overrides Function Clone() As Object
 
@@ -616,6 +616,9 @@ Public Class ShapeText
         t.Anchor = _anchor
         t.AnchorBoundaries = _anchorBoundaries
         t.Size = _size
+        t.FromSec = FromSec
+        t.ToSec = ToSec
+        t.BorderOpacity = _borderOpacity
 
         Return t
 

@@ -93,7 +93,7 @@ Public Class ShapeTrapezoid
 				g.FillPath(brush, path)
 			End Using
 
-			Dim clrBorder As Color = Color.FromArgb(_fillOpacity, _borderColor)
+			Dim clrBorder As Color = Color.FromArgb(_borderOpacity, _borderColor)
 			Using pen As New Pen(clrBorder, _borderThickness)
 				g.DrawPath(pen, path)
 			End Using
@@ -284,6 +284,7 @@ Public Class ShapeTrapezoid
 		End Select
 		_size = CalculateSize()
 		SetNewPoints(New Rectangle(_ptTopLeft, _size))
+		CalculateCenterPoint()
 		SetAnchorPoints(g)
 	End Sub
 

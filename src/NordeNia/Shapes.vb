@@ -197,14 +197,16 @@ Namespace NordeNia
             If lst IsNot Nothing Then
                 ClearShapes()
                 Me.AddRange(lst)
+                UpdateIndicies()
                 RaiseEvent ShapeDraw()
             End If
         End Sub
         Public Sub Redo()
-            Dim lst = _state.Undo()
+            Dim lst = _state.Redo()
             If lst IsNot Nothing Then
                 ClearShapes()
                 Me.AddRange(lst)
+                UpdateIndicies()
                 RaiseEvent ShapeDraw()
             End If
         End Sub
@@ -329,6 +331,9 @@ Namespace NordeNia
                     Case "ShapeText"
                         'new text shape
                         objShape = New ShapeText
+                        objShape.Parse(objIt.Current)
+                    Case "ShapeLineCurve"
+                        objShape = New ShapeLineCurve
                         objShape.Parse(objIt.Current)
                     Case "ShapeNetwork"
                         'new network shape
