@@ -5,8 +5,8 @@ Imports NordeNia.BLL
 
 ''' <summary>
 ''' Shared by every test: Windows Forms is started before OpenCvSharp is first used, a 20-second
-''' test video is made with ffmpeg, and the service stand-in runs on the port that App.config
-''' names, answering version 2.0.0.0.
+''' test video is made with ffmpeg, and the service stand-in runs on 127.0.0.1:8751, where the
+''' API_URL setting is pointed, answering version 2.0.0.0.
 ''' </summary>
 Public Class AppFixture
     Implements IDisposable
@@ -29,6 +29,8 @@ Public Class AppFixture
         End If
         Dim server As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ApiServer.exe")
         _server = Process.Start(New ProcessStartInfo("mono", $"{server} 8751 {ServiceVersion} 2026-12-01 false http://127.0.0.1:8751/x64 http://127.0.0.1:8751/x86 {ReportsPath}") With {.UseShellExecute = False})
+        Dim settings = Type.GetType("NordeNia.My.MySettings, NordeNia").GetProperty("Default").GetValue(Nothing)
+        settings("API_URL") = "http://127.0.0.1:8751/"
         Threading.Thread.Sleep(1500)
     End Sub
 

@@ -255,7 +255,7 @@ Public Class Frame
         Next
 
         ' filter complex 
-        sbFilters.Append("-filter_complex ")
+        sbFilters.Append("-filter_complex """)
         For j As Integer = 0 To arrImagePaths.Count - 1
             ' Cuts each overlay to its shape's duration and restarts its timestamps at zero. For
             ' example, FromSec 2 and ToSec 5 give trim=0:3.
@@ -273,7 +273,7 @@ Public Class Frame
             End If
         Next
 
-        Dim figmpegCmd As String = $"ffmpeg -y {sbInputs.ToString()}{sbFilters.ToString()} {sOutput}"
+        Dim figmpegCmd As String = $"ffmpeg -y {sbInputs.ToString()}{sbFilters.ToString()}"" {sOutput}"
 
         Return New FFMPEGCommand(figmpegCmd, outputVideoPath)
 

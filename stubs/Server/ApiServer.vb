@@ -34,7 +34,7 @@ Module ApiServer
                     .strLatestVersion = args(1), .dtReleaseDate = args(2), .boolForceDownload = CBool(args(3)),
                     .arrDownloadUrl = New With {.x64 = args(4), .x86 = args(5)}}}
             Case "Authenticate"
-                root = New With {.result = False, .message = $"Sign-in refused for {fields("username")}: this is a stand-in service"}
+                root = New With {.result = False, .message = $"Sign-in refused for {fields("username")} on device {fields("unique_id")}: this is a stand-in service"}
             Case "ReportException"
                 File.AppendAllText(args(6), $"user {fields("user_id")}: {fields("details")}{vbLf}{fields("exception")}{vbLf}")
                 root = New With {.result = True, .message = ""}

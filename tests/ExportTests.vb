@@ -1,0 +1,38 @@
+Imports NordeNia.BLL
+
+<Collection("App")>
+Public Class ExportTests
+
+    ''' <summary>
+    ''' Each scene gives a 2 s clip before its frame, the frame's 3 s clip and a 6 s tail: 22 s.
+    ''' </summary>
+    <Fact>
+    Public Sub GenerateVideoJoinsEveryClipAndTheWatermarkPass()
+        AppFixture.SignInTestUser(Userlevel.FREE)
+        Dim output As String = Path.Combine(AppFixture.Folder, "video.mp4")
+        File.Delete(output)
+
+        Dim objExport As New Export(ProjectTests.MakeProject("exportvideo"))
+        Dim completed As String = Nothing
+        AddHandler objExport.Completed, Sub(file) completed = file
+        objExport.Generate(output)
+
+        Assert.Equal(output, completed)
+        Assert.InRange(AppFixture.Duration(output), 21.0, 23.0)
+    End Sub
+
+    ''' <summary>
+    ''' A story is the frames' clips alone: two of 3 s.
+    ''' </summary>
+    <Fact>
+    Public Sub GenerateStoryJoinsTheFrameClips()
+        AppFixture.SignInTestUser(Userlevel.PAID)
+        Dim output As String = Path.Combine(AppFixture.Folder, "story.mp4")
+        File.Delete(output)
+
+        Dim objExport As New ExportStory(ProjectTests.MakeProject("exportstory"))
+        objExport.Generate(output)
+
+        Assert.InRange(AppFixture.Duration(output), 5.5, 6.5)
+    End Sub
+End Class
