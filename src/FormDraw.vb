@@ -168,7 +168,9 @@ Public Class FormDraw
         _moved = False
         If Not BtnSelect.Checked Then Exit Sub
         _activeAnchor = If(_selected Is Nothing, New Anchor(Nothing, AnchorPointType.None), _selected.GetActiveAnchorPoint(r.Location))
-        If _activeAnchor.Type = AnchorPointType.None Then SelectShape(ShapeAt(r.Location))
+        ' A selected shape stays selected while pressed on, so one picked in the list can be
+        ' dragged from under another.
+        If _activeAnchor.Type = AnchorPointType.None AndAlso (_selected Is Nothing OrElse Not _selected.WithinBoundaries(r.Location)) Then SelectShape(ShapeAt(r.Location))
     End Sub
 
     Private Sub PicDraw_MouseMoveRelative(sender As Object, e As MouseEventArgs, r As MouseEventArgs) Handles PicDraw.MouseMoveRelative
@@ -259,9 +261,12 @@ Public Class FormDraw
     End Sub
 
     Private Sub FormDraw_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If Me.DialogResult = DialogResult.OK Then Exit Sub
-        _shapes.ClearShapes()
-        _shapes.Parse(New XPathDocument(New StringReader(_savedShapes)).CreateNavigator().SelectSingleNode("shapes"))
+        If Me.DialogResult <> DialogResult.OK Then
+            _shapes.ClearShapes()
+            _shapes.Parse(New XPathDocument(New StringReader(_savedShapes)).CreateNavigator().SelectSingleNode("shapes"))
+        End If
+        ' The frame's Shapes outlive this form, so their events are let go.
+        _shapes = Nothing
     End Sub
 #End Region
 

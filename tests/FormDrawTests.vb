@@ -47,7 +47,7 @@ Public Class FormDrawTests
     Private Shared Sub AnswerDialog(Of T As Form)(ByVal answer As Action(Of T))
         Dim handler As EventHandler = Nothing
         handler = Sub(sender, e)
-                      Dim dlg = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                      Dim dlg = Application.OpenForms.OfType(Of T)().LastOrDefault()
                       If dlg Is Nothing OrElse Not dlg.Visible Then Exit Sub
                       RemoveHandler Application.Idle, handler
                       answer(dlg)
@@ -106,5 +106,196 @@ Public Class FormDrawTests
         Assert.Equal(New Point(20, 90), CType(objShapes(0), ShapeRectangle).PtBottomLeft)
         Assert.Equal(3, CType(objShapes(7), ShapeNetwork).Nodes.Count)
         form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SelectedShapeMovesAndResizesByItsHandleWithoutJumpingAfterwards()
+        Dim form = OpenNewFrame(ProjectTests.MakeProject("move"), 150)
+        Draw(form, "BtnRectangle", 100, 80, 300, 200)
+        Dim objRectangle = CType(form.Frame.Shapes(0), ShapeRectangle)
+
+        Drag(form, 150, 120, 250, 160)
+        Assert.True(objRectangle.Selected)
+        Assert.Equal(New Point(150, 100), objRectangle.PtTopLeft)
+
+        Drag(form, 350, 220, 400, 260)
+        Assert.Equal(New Size(250, 160), objRectangle.Size)
+        Assert.Equal(New Point(275, 180), objRectangle.PtCenter)
+
+        Drag(form, 200, 150, 300, 200)
+        Assert.Equal(New Point(175, 120), objRectangle.PtTopLeft)
+        form.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Each type's dialog opens on the selected shape, and what it returns, times included, lands
+    ''' on that shape.
+    ''' </summary>
+    <Fact>
+    Public Sub PropertiesDialogOfEveryTypeAppliesWhatItReturns()
+        Dim form = OpenNewFrame(ProjectTests.MakeProject("props"), 150)
+        Draw(form, "BtnRectangle", 20, 20, 120, 90)
+        Draw(form, "BtnLine", 20, 150, 200, 250)
+        Draw(form, "BtnCurve", 250, 150, 400, 250)
+        Click(form, "BtnNetwork")
+        Drag(form, 40, 280, 70, 310)
+        Drag(form, 140, 280, 170, 310)
+        AnswerDialog(Of FormText)(Sub(dlg)
+                                      dlg.Controls.Find("TxtMain", True)(0).Text = "Goal"
+                                      dlg.Close()
+                                  End Sub)
+        Draw(form, "BtnText", 450, 150, 600, 200)
+        Dim objShapes = form.Frame.Shapes
+
+        For Each point In {New Point(70, 55), New Point(110, 200), New Point(325, 200), New Point(155, 295)}
+            Mouse(form, "Down", point.X, point.Y)
+            Mouse(form, "Up", point.X, point.Y)
+            AnswerDialog(Of Form)(Sub(dlg)
+                                      CallByName(dlg, If(TypeOf dlg Is FormNetworkProperties, "NodeBorderThickness", "BorderThickness"), CallType.Let, 7)
+                                      dlg.Controls.Find("TxtStartTime", True)(0).Text = "2"
+                                      dlg.Controls.Find("TxtEndTime", True)(0).Text = "4"
+                                      CType(dlg.Controls.Find("BtnSave", True)(0), Button).PerformClick()
+                                  End Sub)
+            Click(form, "BtnProperties")
+        Next
+        For i As Integer = 0 To 3
+            Assert.Equal({7, 2, 4}, {objShapes(i).BorderThickness, objShapes(i).FromSec, objShapes(i).ToSec})
+        Next
+
+        Mouse(form, "Down", 500, 175)
+        Mouse(form, "Up", 500, 175)
+        AnswerDialog(Of FormText)(Sub(dlg)
+                                      dlg.Controls.Find("TxtMain", True)(0).Text = "Offside"
+                                      dlg.Close()
+                                  End Sub)
+        Mouse(form, "DoubleClick", 500, 175)
+        Assert.Equal("Offside", CType(objShapes(4), ShapeText).StringText)
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ShapesAreReorderedAndDeletedWithTheListFollowing()
+        Dim form = OpenNewFrame(ProjectTests.MakeProject("order"), 150)
+        Draw(form, "BtnRectangle", 20, 20, 120, 90)
+        Draw(form, "BtnEllipse", 150, 20, 250, 90)
+        Draw(form, "BtnCone", 280, 20, 380, 90)
+        Dim objShapes = form.Frame.Shapes
+        Dim names = Function() String.Join(",", objShapes.Select(Function(s) s.GetType().Name.Replace("Shape", "")))
+        Dim rows = Function() String.Join(",", CType(form.Controls("LstShapes"), ListView).Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
+
+        Mouse(form, "Down", 70, 55)
+        Click(form, "BtnBringFront")
+        Assert.Equal("Ellipse,Cone,Rectangle", names())
+        Assert.Equal(names(), rows())
+        Click(form, "BtnSendBackward")
+        Assert.Equal("Ellipse,Rectangle,Cone", names())
+        Click(form, "BtnSendToBack")
+        Assert.Equal("Rectangle,Ellipse,Cone", names())
+        Click(form, "BtnBringForward")
+        Assert.Equal("Ellipse,Rectangle,Cone", names())
+
+        Click(form, "BtnDelete")
+        Assert.Equal("Ellipse,Cone", names())
+        Assert.Equal(names(), rows())
+        Assert.Equal({0, 1}, objShapes.Select(Function(s) s.Index))
+        form.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' Redo brings back what Undo took, and the restored shapes keep their own places, so a later
+    ''' edit lands on the shape that was picked.
+    ''' </summary>
+    <Fact>
+    Public Sub UndoAndRedoRestoreTheShapesAndLaterEditsHitTheRightOne()
+        Dim form = OpenNewFrame(ProjectTests.MakeProject("undo"), 150)
+        Draw(form, "BtnRectangle", 20, 20, 120, 90)
+        Draw(form, "BtnEllipse", 150, 20, 250, 90)
+        Drag(form, 200, 55, 200, 155)
+        Dim objShapes = form.Frame.Shapes
+
+        Click(form, "BtnUndo")
+        Assert.Equal(New Point(200, 55), objShapes(1).PtCenter)
+        Click(form, "BtnUndo")
+        Assert.Equal(1, objShapes.Count)
+        Click(form, "BtnRedo")
+        Click(form, "BtnRedo")
+        Assert.Equal(New Point(200, 155), objShapes(1).PtCenter)
+
+        Drag(form, 200, 155, 200, 255)
+        Assert.Equal({"ShapeRectangle", "ShapeEllipse"}, objShapes.Select(Function(s) s.GetType().Name))
+        Assert.Equal(New Point(200, 255), objShapes(1).PtCenter)
+        form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub NetworkNodesAreSelectedMovedResizedAndDeletedOneByOne()
+        Dim form = OpenNewFrame(ProjectTests.MakeProject("network"), 150)
+        Click(form, "BtnNetwork")
+        Drag(form, 40, 280, 70, 310)
+        Drag(form, 140, 280, 170, 310)
+        Drag(form, 240, 280, 270, 310)
+        Click(form, "BtnSelect")
+        Dim objNetwork = CType(form.Frame.Shapes.Single(), ShapeNetwork)
+
+        Drag(form, 155, 295, 155, 355)
+        Assert.Equal(New Point(155, 355), objNetwork.Nodes(1).PtCenter)
+        Assert.Equal(2, objNetwork.Connections.Count)
+        Dim width As Integer = objNetwork.Nodes(1).ShapeBoundary.Width
+        Drag(form, 170, 355, 190, 355)
+        Assert.True(objNetwork.Nodes(1).ShapeBoundary.Width > width)
+
+        Click(form, "BtnUndo")
+        objNetwork = CType(form.Frame.Shapes.Single(), ShapeNetwork)
+        Mouse(form, "Down", 255, 295)
+        Click(form, "BtnDelete")
+        Assert.Equal(2, objNetwork.Nodes.Count)
+        Assert.Equal(1, objNetwork.Connections.Count)
+        form.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' An edited frame is the same object with the same Shapes; Cancel puts its shapes back and a
+    ''' change made with OK stays, with the tile image redrawn.
+    ''' </summary>
+    <Fact>
+    Public Sub EditFrameKeepsAChangeOnOkAndNothingOnCancel()
+        Dim objProject As Project = ProjectTests.MakeProject("edit")
+        Dim objFrame As Frame = objProject.Scenes(0).Frames(0)
+        Dim objShapes As Shapes = objFrame.Shapes
+
+        Dim form As New FormDraw(objProject.Video, objFrame) With {.Frame = objFrame}
+        form.Show()
+        Application.DoEvents()
+        Draw(form, "BtnEllipse", 400, 20, 500, 90)
+        Drag(form, 150, 120, 250, 160)
+        form.Close()
+        Assert.Same(objShapes, objFrame.Shapes)
+        Assert.Equal({"ShapeRectangle", "ShapeLine"}, objShapes.Select(Function(s) s.GetType().Name))
+        Assert.Equal(New Point(100, 80), CType(objShapes(0), ShapeRectangle).PtTopLeft)
+
+        form = New FormDraw(objProject.Video, objFrame) With {.Frame = objFrame}
+        form.Show()
+        Application.DoEvents()
+        CType(form.Controls("LstShapes"), ListView).Items(0).Selected = True
+        Drag(form, 150, 120, 250, 160)
+        CType(form.Controls.Find("BtnOk", True)(0), Button).PerformClick()
+        form.Close()
+        Assert.Same(objFrame, form.Frame)
+        Assert.Equal(New Point(150, 100), CType(objFrame.Shapes(0), ShapeRectangle).PtTopLeft)
+        Assert.NotEqual(CType(objFrame.BgImage, Bitmap).GetPixel(320, 210), CType(objFrame.Image, Bitmap).GetPixel(320, 210))
+    End Sub
+
+    ''' <summary>
+    ''' Undo works on clones, so a clone must keep what the editor relies on.
+    ''' </summary>
+    <Fact>
+    Public Sub ClonesKeepTimesOpacityAndTheNetworkId()
+        Dim objText As New ShapeText("Goal", Color.White, Color.Black, 1, 255, "DejaVu Sans", Color.Black, 12, FontStyle.Regular, 255, TextAlign.MIDDLE_CENTER, Drawing2D.DashStyle.Solid) With {.FromSec = 2, .ToSec = 9, .BorderOpacity = 40}
+        Dim objClone = CType(objText.Clone(), ShapeText)
+        Assert.Equal({2, 9, 40}, {objClone.FromSec, objClone.ToSec, objClone.BorderOpacity})
+
+        Dim objNetwork As New ShapeNetwork(Color.White, 255, Color.Black, 1, 255, Drawing2D.DashStyle.Solid, 1, Color.Black, 255, Drawing2D.DashStyle.Solid)
+        objNetwork.AddNode(New ShapeEllipse(Color.White, 255, Color.Black, 1, 255, Drawing2D.DashStyle.Solid), New Point(0, 0), New Point(20, 20))
+        Assert.Equal(objNetwork.Nodes(0).ParentId, CType(objNetwork.Clone(), ShapeNetwork).Id)
     End Sub
 End Class
