@@ -2,6 +2,7 @@
 ' It hands on to LibVLCSharp's MediaPlayer, with the machine's libvlc, and draws the video into
 ' the control's own window. Only the members the program calls are here.
 Imports System.IO
+Imports System.Runtime.InteropServices
 Imports LibVLCSharp.Shared
 
 Namespace Vlc.DotNet.Core
@@ -128,7 +129,27 @@ Namespace Vlc.DotNet.Forms
             End Get
         End Property
 
+        <DllImport("libdl.so.2")>
+        Private Shared Function dlopen(ByVal fileName As String, ByVal flags As Integer) As IntPtr
+        End Function
+
+        ''' <summary>
+        ''' OpenCvSharp's native library carries its own, newer ffmpeg and Mono loads it into the
+        ''' global scope, where libvlc's ffmpeg plugins would bind to it and crash. Loading those
+        ''' plugins first, bound at once to their own libraries (RTLD_NOW Or RTLD_DEEPBIND), keeps
+        ''' the two apart; libvlc then finds them already loaded.
+        ''' </summary>
+        Private Shared Sub LoadFFmpegPlugins()
+            For Each folder As String In Directory.GetDirectories("/usr/lib", "*-linux-gnu").Select(Function(d) Path.Combine(d, "vlc", "plugins")).Where(AddressOf Directory.Exists)
+                For Each plugin As String In {"codec/libavcodec_plugin.so", "demux/libavformat_plugin.so", "access/libavio_plugin.so", "video_chroma/libswscale_plugin.so",
+                                              "video_filter/libpostproc_plugin.so", "packetizer/libpacketizer_avparser_plugin.so"}
+                    If File.Exists(Path.Combine(folder, plugin)) Then dlopen(Path.Combine(folder, plugin), &H2 Or &H8)
+                Next
+            Next
+        End Sub
+
         Public Sub EndInit()
+            LoadFFmpegPlugins()
             _libVlc = New LibVLC()
             _player = New MediaPlayer(_libVlc)
             _vlcMediaPlayer = New Vlc.DotNet.Core.VlcMediaPlayer(_player)
