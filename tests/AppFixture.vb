@@ -29,7 +29,13 @@ Public Class AppFixture
         End If
         Dim server As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ApiServer.exe")
         _server = Process.Start(New ProcessStartInfo("mono", $"{server} 8751 {ServiceVersion} 2026-12-01 false http://127.0.0.1:8751/x64 http://127.0.0.1:8751/x86 {ReportsPath}") With {.UseShellExecute = False})
-        Dim settings = Type.GetType("NordeNia.My.MySettings, NordeNia").GetProperty("Default").GetValue(Nothing)
+        ' Every user setting starts from its shipped default, whatever an earlier run saved.
+        Dim settings = CType(Type.GetType("NordeNia.My.MySettings, NordeNia").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
+        For Each setting As System.Configuration.SettingsProperty In settings.Properties
+            If setting.Attributes.ContainsKey(GetType(System.Configuration.UserScopedSettingAttribute)) AndAlso CStr(setting.DefaultValue) <> "" Then
+                settings(setting.Name) = ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue))
+            End If
+        Next
         settings("API_URL") = "http://127.0.0.1:8751/"
         Threading.Thread.Sleep(1500)
     End Sub

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports NordeNia.BLL
 Imports NordeNia.NordeNia
 
@@ -13,51 +12,25 @@ Public Class FormDrawTests
         Return form
     End Function
 
-    Private Shared Sub Click(ByVal form As Form, ByVal button As String)
-        CType(form.Controls("ToolDraw"), ToolStrip).Items(button).PerformClick()
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>
     ''' A mouse event on the picture box at a point in video pixels.
     ''' </summary>
-    Private Shared Sub Mouse(ByVal form As Form, ByVal kind As String, ByVal x As Integer, ByVal y As Integer)
+    Public Shared Sub Mouse(ByVal form As Form, ByVal kind As String, ByVal x As Integer, ByVal y As Integer)
         Dim pic = CType(form.Controls("PicDraw"), PictureBox)
-        Dim pt As New Point(CInt(x * pic.Width / pic.Image.Width), CInt(y * pic.Height / pic.Image.Height))
-        Dim args As New MouseEventArgs(MouseButtons.Left, If(kind = "DoubleClick", 2, 1), pt.X, pt.Y, 0)
-        GetType(Control).GetMethod($"OnMouse{kind}", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(pic, {args})
-        Application.DoEvents()
+        UserActions.Mouse(pic, kind, CInt(x * pic.Width / pic.Image.Width), CInt(y * pic.Height / pic.Image.Height))
     End Sub
 
-    Private Shared Sub Drag(ByVal form As Form, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
+    Public Shared Sub Drag(ByVal form As Form, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
         Mouse(form, "Down", x1, y1)
         Mouse(form, "Move", x2, y2)
         Mouse(form, "Up", x2, y2)
     End Sub
 
-    Private Shared Sub Draw(ByVal form As Form, ByVal tool As String, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
+    Public Shared Sub Draw(ByVal form As Form, ByVal tool As String, ByVal x1 As Integer, ByVal y1 As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
         Click(form, tool)
         Drag(form, x1, y1, x2, y2)
         Click(form, "BtnSelect")
     End Sub
-
-    ''' <summary>
-    ''' Answers the next dialog of type T once it is open, as a user would.
-    ''' </summary>
-    Private Shared Sub AnswerDialog(Of T As Form)(ByVal answer As Action(Of T))
-        Dim handler As EventHandler = Nothing
-        handler = Sub(sender, e)
-                      Dim dlg = Application.OpenForms.OfType(Of T)().LastOrDefault()
-                      If dlg Is Nothing OrElse Not dlg.Visible Then Exit Sub
-                      RemoveHandler Application.Idle, handler
-                      answer(dlg)
-                  End Sub
-        AddHandler Application.Idle, handler
-    End Sub
-
-    Private Shared Function Field(Of T)(ByVal form As Form, ByVal name As String) As T
-        Return CType(form.GetType().GetField($"_{name}", BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.IgnoreCase).GetValue(form), T)
-    End Function
 #End Region
 
     ''' <summary>
@@ -84,7 +57,7 @@ Public Class FormDrawTests
         Drag(form, 140, 280, 170, 310)
         Drag(form, 240, 280, 270, 310)
         Click(form, "BtnCloseNetwork")
-        CType(form.Controls.Find("BtnOk", True)(0), Button).PerformClick()
+        Click(form, "BtnOk")
 
         Dim types = {"ShapeRectangle", "ShapeEllipse", "ShapeCone", "ShapeTrapezoid", "ShapeLine", "ShapeLineCurve", "ShapeText", "ShapeNetwork"}
         Assert.Equal(DialogResult.OK, form.DialogResult)
@@ -278,7 +251,7 @@ Public Class FormDrawTests
         Application.DoEvents()
         CType(form.Controls("LstShapes"), ListView).Items(0).Selected = True
         Drag(form, 150, 120, 250, 160)
-        CType(form.Controls.Find("BtnOk", True)(0), Button).PerformClick()
+        Click(form, "BtnOk")
         form.Close()
         Assert.Same(objFrame, form.Frame)
         Assert.Equal(New Point(150, 100), CType(objFrame.Shapes(0), ShapeRectangle).PtTopLeft)

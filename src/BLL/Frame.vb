@@ -352,11 +352,12 @@ Public Class Frame
     End Function
 
     ''' <summary>
-    ''' Shapes is handed over as is, not cloned here. The clone gets a new Id, and Index, X, Y and
-    ''' OutputVideoPath are not carried over. GetImage extracts the frame from the video again.
+    ''' Shapes is handed over as is, not cloned here. The clone keeps the Id, so a frame tile and
+    ''' the scene's copy name the same frame; Index, X, Y and OutputVideoPath are not carried over.
+    ''' GetImage extracts the frame from the video again.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Return New Frame(CInt(_frameNumber), _shapes, _videoPath, _width, _height) With {.BgImage = _bgImage, .Image = GetImage(), .SceneId = _sceneId, .Shapes = _shapes,
+        Return New Frame(CInt(_frameNumber), _shapes, _videoPath, _width, _height) With {.Id = _id, .BgImage = _bgImage, .Image = GetImage(), .SceneId = _sceneId, .Shapes = _shapes,
             .FrameHeightInDrawing = _FrameHeightInDrawing, .StartTime = _startTime, .EndTime = _endTime}
     End Function
 

@@ -38,8 +38,11 @@ Public Class Frames
         Refresh()
     End Sub
 
+    ''' <summary>
+    ''' Removes by Id, since the frame a caller holds may be a clone of the one stored here.
+    ''' </summary>
     Public Sub RemoveFrame(ByVal objFrame As Frame)
-        MyBase.Remove(objFrame)
+        MyBase.RemoveAll(Function(f) f.Id = objFrame.Id)
 
         Refresh()
     End Sub

@@ -276,9 +276,9 @@ Public Class Timeline
             Dim objScene As Scene = _project.Scenes(i)
             Dim dblStartSceneX As Single = ConvertFromVideoToCanvas(objScene.FromSec - intStartSec) + _offsetStart
 
-            ' A scene is drawn only if it starts strictly right of the left margin. A scene
-            ' starting at or before StartSec is skipped.
-            If dblStartSceneX > _offsetStart Then 'draw scene
+            ' A scene is drawn only if it starts at or right of the left margin. A scene
+            ' starting before StartSec is skipped.
+            If dblStartSceneX >= _offsetStart Then 'draw scene
                 Dim objIcon As Image = New Bitmap(My.Resources.edit_scene, New Size(16, 16))
 
                 Dim objRectangle = New Rectangle
@@ -318,11 +318,12 @@ Public Class Timeline
                 Continue For
             End If
             For Each myFrame As Frame In objScene.Frames
-                ' FrameNumber is placed as seconds on the same scale, and only frames in [start,
-                ' end) are drawn.
-                If myFrame.FrameNumber >= intStartSec AndAlso myFrame.FrameNumber < intEndSec Then
+                ' The frame's time in seconds is placed on the same scale, and only frames in
+                ' [start, end) are drawn.
+                Dim sngFrameSec As Single = Utilities.FrameNumber2Sec(myFrame.FrameNumber, _project.Video.Fps)
+                If sngFrameSec >= intStartSec AndAlso sngFrameSec < intEndSec Then
                     Dim objFrameLine As New Line()
-                    objFrameLine.X1 = ConvertFromVideoToCanvas(myFrame.FrameNumber - intStartSec) + _offsetStart
+                    objFrameLine.X1 = ConvertFromVideoToCanvas(sngFrameSec - intStartSec) + _offsetStart
                     objFrameLine.X2 = objFrameLine.X1
                     objFrameLine.Y1 = _canvas.Height - myFrame.FrameHeightInDrawing
                     objFrameLine.Y2 = _canvas.Height

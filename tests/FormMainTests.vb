@@ -1,0 +1,309 @@
+Imports NordeNia.BLL
+Imports NordeNia.NordeNia
+
+''' <summary>
+''' FormMain's jobs, done as a user does them: its buttons, menus, timeline and frame tiles.
+''' </summary>
+<Collection("App")>
+Public Class FormMainTests
+
+    Private Shared Function OpenMain(ByVal objProject As Project) As FormMain
+        Dim form As New FormMain(objProject)
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Closing asks whether to save; the answer is No.
+    ''' </summary>
+    Private Shared Sub CloseMain(ByVal form As FormMain)
+        Answered.ForEach(Sub(dlg) dlg.Dispose())
+        Answered.Clear()
+        AnswerMessage(DialogResult.No)
+        form.Close()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub MenuClick(ByVal form As Form, ByVal name As String)
+        CType(Member(form, name), ToolStripItem).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' A click on the timeline at a time in seconds, on the scene bar.
+    ''' </summary>
+    Private Shared Sub TimelineClick(ByVal form As FormMain, ByVal seconds As Double, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        Dim objTimeline = CType(Member(form, "_objTimeline"), Timeline)
+        Dim width As Integer = objTimeline.Canvas.Width
+        Dim x As Integer = CInt(0.03 * width + (seconds - objTimeline.StartSec) * width * 0.94 / (objTimeline.EndSec - objTimeline.StartSec))
+        Mouse(objTimeline.Canvas, "Down", x, objTimeline.Canvas.Height - 8, button)
+    End Sub
+
+    Private Shared Function Tiles(ByVal form As FormMain) As List(Of PictureBoxOverlay)
+        Return CType(Member(form, "PnlFrames"), Panel).Controls.OfType(Of PictureBoxOverlay)().ToList()
+    End Function
+
+    <Fact>
+    Public Sub PlaybackControlsDriveThePlayer()
+        AppFixture.SignInTestUser()
+        Dim form = OpenMain(ProjectTests.MakeProject("playback"))
+        Dim player = CType(Member(form, "_vlcPlayer"), Vlc.DotNet.Forms.VlcControl).VlcMediaPlayer
+        Assert.True(WaitFor(Function() player.IsPlaying))
+
+        Click(form, "BtnPlayPause")
+        Assert.True(WaitFor(Function() Not player.IsPlaying))
+        Click(form, "BtnPlayPause")
+        Assert.True(WaitFor(Function() player.IsPlaying))
+
+        Dim trackBar = CType(Member(form, "TrkVideo"), TrackBar)
+        trackBar.Value = 12
+        Raise(trackBar, "OnScroll")
+        Assert.True(WaitFor(Function() player.Time >= 12000))
+        Click(form, "BtnPlayPause")
+        Assert.True(WaitFor(Function() Not player.IsPlaying))
+        Click(form, "BtnNextFrame")
+        Assert.False(player.IsPlaying)
+        Assert.Equal(Utilities.TimeToFrameNumber(player.Time, 25), CInt(Member(form, "_currentTimelineFrame")), 1)
+        Click(form, "BtnFirstFrame")
+        Assert.True(WaitFor(Function() player.Time < 5000))
+
+        Click(form, "BtnVolume")
+        Assert.True(WaitFor(Function() player.Audio.Volume = 100))
+        Click(form, "BtnVolume")
+        Assert.True(WaitFor(Function() player.Audio.Volume = 0))
+        CloseMain(form)
+    End Sub
+
+    ''' <summary>
+    ''' Scenes and frames are drawn where their times fall, a click in a scene seeks there and
+    ''' allows a frame, and zoom and scroll change the visible seconds.
+    ''' </summary>
+    <Fact>
+    Public Sub TimelineShowsScenesAndFramesAndClicksSeek()
+        AppFixture.SignInTestUser()
+        Dim objProject = ProjectTests.MakeProject("timeline")
+        Dim form = OpenMain(objProject)
+        Dim objTimeline = CType(Member(form, "_objTimeline"), Timeline)
+        Dim canvas = CType(objTimeline.Canvas.Image, Bitmap)
+        Dim xAt = Function(sec As Double) CInt(0.03 * canvas.Width + sec * canvas.Width * 0.94 / 20)
+        Assert.Equal(xAt(0), objProject.Scenes(0).FromPoint.X, 1)
+        Assert.Equal(xAt(10), objProject.Scenes(1).FromPoint.X, 1)
+        Assert.Equal(Color.Beige.ToArgb(), canvas.GetPixel(xAt(12), canvas.Height - 3).ToArgb())
+
+        TimelineClick(form, 5)
+        Assert.True(CBool(Member(form, "_boolCanAddFrame")))
+        Assert.Equal(125, CInt(Member(form, "_currentTimelineFrame")), 2)
+        Dim player = CType(Member(form, "_vlcPlayer"), Vlc.DotNet.Forms.VlcControl).VlcMediaPlayer
+        Assert.True(WaitFor(Function() Math.Abs(player.Time - 5000) < 1000))
+        TimelineClick(form, 9)
+        Assert.False(CBool(Member(form, "_boolCanAddFrame")))
+
+        Raise(CType(Member(form, "BtnZoomIn"), Control), "OnClick")
+        Assert.Equal(18, objTimeline.EndSec)
+        Raise(CType(Member(form, "BtnZoomOut"), Control), "OnClick")
+        Assert.Equal(20, objTimeline.EndSec)
+        CType(Member(form, "HScrollTimeline"), HScrollBar).Value = 4
+        Application.DoEvents()
+        Assert.Equal({4, 24}, {objTimeline.StartSec, objTimeline.EndSec})
+        CloseMain(form)
+    End Sub
+
+    ''' <summary>
+    ''' A scene must last two seconds, must not collide with another, and a free user stops at
+    ''' the allowed number of scenes.
+    ''' </summary>
+    <Fact>
+    Public Sub AddSceneChecksLengthCollisionAndTheFreeLimit()
+        Dim objUser = AppFixture.SignInTestUser()
+        objUser.ScenesAllowed = 3
+        Dim objProject = ProjectTests.MakeProject("addscene")
+        Dim form = OpenMain(objProject)
+        Dim said As Func(Of String) = Nothing
+        AnswerDialog(Of FormAddScene)(Sub(dlg)
+                                          dlg.Controls.Find("TxtSceneName", True)(0).Text = "Corner"
+                                          dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:18"
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:19"
+                                          said = AnswerMessage(DialogResult.OK)
+                                          CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:20"
+                                          CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
+                                      End Sub)
+        Click(form, "BtnAddScene")
+        Assert.Equal("Scene must be at least two seconds length", said())
+        Assert.Equal({"Scene 0", "Scene 10", "Corner"}, objProject.Scenes.Select(Function(s) s.Name))
+        Assert.Equal({18.0F, 20.0F}, {objProject.Scenes(2).FromSec, objProject.Scenes(2).ToSec})
+
+        objUser.ScenesAllowed = 4
+        AnswerDialog(Of FormAddScene)(Sub(dlg)
+                                          dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:05"
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:09"
+                                          said = AnswerMessage(DialogResult.OK)
+                                          AnswerDialog(Of FormAddScene)(Sub(again) again.DialogResult = DialogResult.Cancel)
+                                          CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
+                                      End Sub)
+        Click(form, "BtnAddScene")
+        Assert.StartsWith("Scene collides", said())
+        Assert.Equal(3, objProject.Scenes.Count)
+
+        objUser.ScenesAllowed = 3
+        said = AnswerMessage(DialogResult.No)
+        Click(form, "BtnAddScene")
+        Assert.StartsWith("You have reached the maximum limit of FREE scenes", said())
+        Assert.Equal(3, objProject.Scenes.Count)
+        CloseMain(form)
+    End Sub
+
+    ''' <summary>
+    ''' A right click picks the scene; editing keeps its frames inside it, and deleting takes the
+    ''' scene and its frame tiles away.
+    ''' </summary>
+    <Fact>
+    Public Sub EditSceneAndDeleteScene()
+        AppFixture.SignInTestUser()
+        Dim objProject = ProjectTests.MakeProject("editscene")
+        Dim form = OpenMain(objProject)
+        TimelineClick(form, 15, MouseButtons.Right)
+
+        Dim said As Func(Of String) = Nothing
+        AnswerDialog(Of FormAddScene)(Sub(dlg)
+                                          dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:13"
+                                          said = AnswerMessage(DialogResult.OK)
+                                          CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
+                                      End Sub)
+        MenuClick(form, "EditSceneToolStripMenuItem")
+        Assert.Contains("outside the scene's time range", said())
+        Assert.Equal(10.0F, objProject.Scenes(1).FromSec)
+
+        AnswerDialog(Of FormAddScene)(Sub(dlg)
+                                          dlg.Controls.Find("TxtSceneName", True)(0).Text = "Second half"
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:19"
+                                          CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
+                                      End Sub)
+        MenuClick(form, "EditSceneToolStripMenuItem")
+        Assert.Equal({"Second half", "19"}, {objProject.Scenes(1).Name, CStr(objProject.Scenes(1).ToSec)})
+
+        AnswerMessage(DialogResult.Yes)
+        MenuClick(form, "DeleteSceneMnuTimeline")
+        Assert.Equal({"Scene 0"}, objProject.Scenes.Select(Function(s) s.Name))
+        Assert.Equal({50.0F}, Tiles(form).Select(Function(t) CType(t.Tag, Frame).FrameNumber))
+        CloseMain(form)
+    End Sub
+
+    ''' <summary>
+    ''' A frame added inside a scene gets a tile showing the drawing; editing it from its tile
+    ''' keeps the change in the scene's frame; deleting it takes tile and frame away.
+    ''' </summary>
+    <Fact>
+    Public Sub AddEditAndDeleteAFrameFromItsTile()
+        AppFixture.SignInTestUser()
+        Dim objProject = ProjectTests.MakeProject("addframe")
+        Dim form = OpenMain(objProject)
+        TimelineClick(form, 5)
+        AnswerDialog(Of FormDraw)(Sub(dlg)
+                                      FormDrawTests.Draw(dlg, "BtnEllipse", 300, 100, 500, 300)
+                                      Click(dlg, "BtnOk")
+                                  End Sub)
+        Click(form, "BtnAddFrame")
+        Dim objScene As Scene = objProject.Scenes(0)
+        Assert.Equal({50.0F, 125.0F}, objScene.Frames.Select(Function(f) f.FrameNumber))
+        Assert.Equal(3, Tiles(form).Count)
+        Dim tile = Tiles(form).Single(Function(t) CType(t.Tag, Frame).FrameNumber = 125)
+        Assert.NotEqual(CType(objScene.Frames(1).BgImage, Bitmap).GetPixel(400, 200), CType(tile.Image, Bitmap).GetPixel(400, 200))
+
+        AnswerDialog(Of FormDraw)(Sub(dlg)
+                                      FormDrawTests.Drag(dlg, 400, 200, 200, 200)
+                                      Click(dlg, "BtnOk")
+                                  End Sub)
+        Raise(tile, "OnDoubleClick")
+        Assert.Equal(New Point(200, 200), objScene.Frames(1).Shapes(0).PtCenter)
+        Assert.Equal(objScene.Frames(1).Id, CType(tile.Tag, Frame).Id)
+
+        Mouse(tile, "Enter", 5, 5)
+        MenuClick(form, "DeleteFrameToolStripMenuItem")
+        Assert.Equal({50.0F}, objScene.Frames.Select(Function(f) f.FrameNumber))
+        Assert.Equal(2, Tiles(form).Count)
+        CloseMain(form)
+    End Sub
+
+    <Fact>
+    Public Sub FreeUserStopsAtTheAllowedFrames()
+        AppFixture.SignInTestUser().FramesAllowed = 1
+        Dim objProject = ProjectTests.MakeProject("framelimit")
+        Dim form = OpenMain(objProject)
+        TimelineClick(form, 5)
+        Dim said = AnswerMessage(DialogResult.No)
+        Click(form, "BtnAddFrame")
+        Assert.StartsWith("You have reached the maximum limit", said())
+        Assert.Equal(1, objProject.Scenes(0).Frames.Count)
+        CloseMain(form)
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheProjectThatReopens()
+        AppFixture.SignInTestUser()
+        Dim objProject = ProjectTests.MakeProject("save")
+        File.Delete(objProject.XmlPath)
+        Dim form = OpenMain(objProject)
+        AnswerMessage(DialogResult.OK)
+        MenuClick(form, "SaveMnuMain")
+        CloseMain(form)
+
+        Dim objLoaded As New Project()
+        objLoaded.Load(objProject.XmlPath, True)
+        Assert.Equal(2, objLoaded.Scenes.Count)
+        Assert.Equal({"ShapeRectangle", "ShapeLine"}, objLoaded.Scenes(0).Frames(0).Shapes.Select(Function(s) s.GetType().Name))
+    End Sub
+
+    ''' <summary>
+    ''' What FormOptions saves is the style FormDraw gives a new shape.
+    ''' </summary>
+    <Fact>
+    Public Sub OptionsSetTheStyleOfNewShapes()
+        AppFixture.SignInTestUser()
+        Dim form = OpenMain(ProjectTests.MakeProject("options"))
+        AnswerDialog(Of FormOptions)(Sub(dlg)
+                                         CType(dlg.Controls.Find("TrkFillOpacity", True)(0), TrackBar).Value = 77
+                                         CType(dlg.Controls.Find("TrkBorderWidth", True)(0), TrackBar).Value = 6
+                                         Click(dlg, "BtnSave")
+                                     End Sub)
+        MenuClick(form, "OptionsMnuMain")
+        CloseMain(form)
+
+        Dim draw As New FormDraw(ProjectTests.MakeProject("options").Video, 150)
+        draw.Show()
+        FormDrawTests.Draw(draw, "BtnRectangle", 20, 20, 120, 90)
+        Assert.Equal({77, 6}, {draw.Frame.Shapes(0).FillOpacity, draw.Frame.Shapes(0).BorderThickness})
+        draw.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsTheSignedInUserAndLicence()
+        API.Initialize()
+        Dim objUser = AppFixture.SignInTestUser()
+        objUser.Username = "coach"
+        Using form As New FormAbout()
+            form.Show()
+            Application.DoEvents()
+            Assert.Equal("Username: coach", form.Controls.Find("LblUsername", True)(0).Text)
+            Assert.Equal("FREE License", form.Controls.Find("LblLicense", True)(0).Text)
+        End Using
+        objUser.UserLevel = Userlevel.PAID
+        Using form As New FormAbout()
+            Assert.Equal("Paid License", form.Controls.Find("LblLicense", True)(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GlobalExceptionHandlerReportsAndShowsTheError()
+        AppFixture.SignInTestUser()
+        Dim said = AnswerMessage(DialogResult.OK)
+        Try
+            Throw New IOException("tape jammed")
+        Catch ex As IOException
+            GlobalExceptionHandler.HandleException(ex, "Thread Exception")
+        End Try
+        Assert.Contains("tape jammed", said())
+        Assert.Contains("tape jammed", File.ReadAllText(AppFixture.ReportsPath))
+    End Sub
+End Class
