@@ -43,4 +43,23 @@ Public Class ServiceTests
             Assert.Contains("2026-12-01", form.Controls("LblReleaseDate").Text)
         End Using
     End Sub
+
+    ''' <summary>
+    ''' Without internet the window says so; a sign-in reaches the stand-in and its refusal is shown.
+    ''' </summary>
+    <Fact>
+    Public Sub SignInWindowShowsTheServiceRefusal()
+        API.Initialize()
+        Using form As New FormLogin()
+            form.Show()
+            Application.DoEvents()
+            Assert.Equal("Please connect to the internet", form.Controls.Find("LblErrorMessage", True)(0).Text)
+            form.Controls.Find("TxtUsername", True)(0).Text = "bob"
+            Dim said = AnswerMessage(DialogResult.OK)
+            Raise(form.Controls.Find("BtnLogin", True)(0), "OnClick")
+            Assert.StartsWith("Sign-in refused for bob on device", said())
+            Assert.Equal(DialogResult.None, form.DialogResult)
+            form.Close()
+        End Using
+    End Sub
 End Class

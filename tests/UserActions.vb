@@ -69,6 +69,16 @@ Public Module UserActions
     End Function
 
     ''' <summary>
+    ''' Answers the next file dialog with a path, typed in its file name box.
+    ''' </summary>
+    Public Sub AnswerFile(ByVal path As String)
+        AnswerDialog(Of Form)(Sub(dlg)
+                                  dlg.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = path
+                                  dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                              End Sub)
+    End Sub
+
+    ''' <summary>
     ''' A private field or property of the program's object, as the object itself holds it.
     ''' </summary>
     Public Function Member(ByVal target As Object, ByVal name As String) As Object
