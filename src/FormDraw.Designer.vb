@@ -57,6 +57,7 @@ Partial Class FormDraw
         'ToolDraw
         '
         Me.ToolDraw.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BtnSelect, Me.BtnRectangle, Me.BtnEllipse, Me.BtnCone, Me.BtnTrapezoid, Me.BtnLine, Me.BtnCurve, Me.BtnText, Me.BtnNetwork, Me.BtnCloseNetwork, Me.ToolSeparator1, Me.BtnProperties, Me.BtnDelete, Me.BtnSendToBack, Me.BtnSendBackward, Me.BtnBringForward, Me.BtnBringFront, Me.ToolSeparator2, Me.BtnUndo, Me.BtnRedo})
+        Me.ToolDraw.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Flow
         Me.ToolDraw.Name = "ToolDraw"
         Me.ToolDraw.TabIndex = 0
         '
