@@ -31,6 +31,15 @@ Public Class FormDrawTests
         Drag(form, x1, y1, x2, y2)
         Click(form, "BtnSelect")
     End Sub
+    ''' <summary>
+    ''' Types the text into the next FormText and closes it.
+    ''' </summary>
+    Private Shared Sub AnswerText(ByVal text As String)
+        AnswerDialog(Of FormText)(Sub(dlg)
+                                      dlg.Controls.Find("TxtMain", True)(0).Text = text
+                                      dlg.Close()
+                                  End Sub)
+    End Sub
 #End Region
 
     ''' <summary>
@@ -47,10 +56,7 @@ Public Class FormDrawTests
         Draw(form, "BtnTrapezoid", 410, 20, 510, 90)
         Draw(form, "BtnLine", 20, 150, 200, 250)
         Draw(form, "BtnCurve", 250, 150, 400, 250)
-        AnswerDialog(Of FormText)(Sub(dlg)
-                                      dlg.Controls.Find("TxtMain", True)(0).Text = "Goal"
-                                      dlg.Close()
-                                  End Sub)
+        AnswerText("Goal")
         Draw(form, "BtnText", 450, 150, 600, 200)
         Click(form, "BtnNetwork")
         Drag(form, 40, 280, 70, 310)
@@ -113,10 +119,7 @@ Public Class FormDrawTests
         Click(form, "BtnNetwork")
         Drag(form, 40, 280, 70, 310)
         Drag(form, 140, 280, 170, 310)
-        AnswerDialog(Of FormText)(Sub(dlg)
-                                      dlg.Controls.Find("TxtMain", True)(0).Text = "Goal"
-                                      dlg.Close()
-                                  End Sub)
+        AnswerText("Goal")
         Draw(form, "BtnText", 450, 150, 600, 200)
         Dim objShapes = form.Frame.Shapes
 
@@ -137,10 +140,7 @@ Public Class FormDrawTests
 
         Mouse(form, "Down", 500, 175)
         Mouse(form, "Up", 500, 175)
-        AnswerDialog(Of FormText)(Sub(dlg)
-                                      dlg.Controls.Find("TxtMain", True)(0).Text = "Offside"
-                                      dlg.Close()
-                                  End Sub)
+        AnswerText("Offside")
         Mouse(form, "DoubleClick", 500, 175)
         Assert.Equal("Offside", CType(objShapes(4), ShapeText).StringText)
         form.Dispose()
