@@ -17,6 +17,15 @@ Public Class AppFixture
     Public Shared ReadOnly ReportsPath As String = Path.Combine(Folder, "reports.log")
     Private ReadOnly _server As Process
 
+    ''' <summary>
+    ''' The program's My.Settings, which is Friend to it.
+    ''' </summary>
+    Public Shared ReadOnly Property Settings As System.Configuration.ApplicationSettingsBase
+        Get
+            Return CType(Type.GetType("NordeNia.My.MySettings, NordeNia").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
+        End Get
+    End Property
+
     Public Sub New()
         Using form As New Form()
             form.Show()
@@ -30,13 +39,12 @@ Public Class AppFixture
         Dim server As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ApiServer.exe")
         _server = Process.Start(New ProcessStartInfo("mono", $"{server} 8751 {ServiceVersion} 2026-12-01 false http://127.0.0.1:8751/x64 http://127.0.0.1:8751/x86 {ReportsPath}") With {.UseShellExecute = False})
         ' Every user setting starts from its shipped default, whatever an earlier run saved.
-        Dim settings = CType(Type.GetType("NordeNia.My.MySettings, NordeNia").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
-        For Each setting As System.Configuration.SettingsProperty In settings.Properties
+        For Each setting As System.Configuration.SettingsProperty In Settings.Properties
             If setting.Attributes.ContainsKey(GetType(System.Configuration.UserScopedSettingAttribute)) AndAlso CStr(setting.DefaultValue) <> "" Then
-                settings(setting.Name) = ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue))
+                Settings(setting.Name) = ComponentModel.TypeDescriptor.GetConverter(setting.PropertyType).ConvertFromInvariantString(CStr(setting.DefaultValue))
             End If
         Next
-        settings("API_URL") = "http://127.0.0.1:8751/"
+        Settings("API_URL") = "http://127.0.0.1:8751/"
         Threading.Thread.Sleep(1500)
     End Sub
 

@@ -14,17 +14,6 @@ Public Class FormMainTests
         Return form
     End Function
 
-    ''' <summary>
-    ''' Closing asks whether to save; the answer is No.
-    ''' </summary>
-    Private Shared Sub CloseMain(ByVal form As FormMain)
-        Answered.ForEach(Sub(dlg) dlg.Dispose())
-        Answered.Clear()
-        AnswerMessage(DialogResult.No)
-        form.Close()
-        Application.DoEvents()
-    End Sub
-
     Private Shared Sub MenuClick(ByVal form As Form, ByVal name As String)
         CType(Member(form, name), ToolStripItem).PerformClick()
         Application.DoEvents()

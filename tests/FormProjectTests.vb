@@ -13,8 +13,7 @@ Public Class FormProjectTests
     ''' FormProject as it is once sign-in returned OK: its Initialize has run on the project folder.
     ''' </summary>
     Private Shared Function OpenProjects() As FormProject
-        Dim settings = CType(Type.GetType("NordeNia.My.MySettings, NordeNia").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
-        settings("APP_PROJECT") = Folder
+        AppFixture.Settings("APP_PROJECT") = Folder
         Dim form As New FormProject()
         form.GetType().GetMethod("Initialize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, Nothing)
         Return form
@@ -30,11 +29,7 @@ Public Class FormProjectTests
     Private Shared Function CloseOpened(ByVal form As FormProject) As Project
         Dim main = CType(Member(form, "_objFrmMain"), FormMain)
         Dim objProject = CType(Member(main, "_project"), Project)
-        Answered.ForEach(Sub(dlg) dlg.Dispose())
-        Answered.Clear()
-        AnswerMessage(DialogResult.No)
-        main.Close()
-        Application.DoEvents()
+        CloseMain(main)
         Return objProject
     End Function
 

@@ -69,6 +69,17 @@ Public Module UserActions
     End Function
 
     ''' <summary>
+    ''' Closes a FormMain, which asks whether to save; the answer is No.
+    ''' </summary>
+    Public Sub CloseMain(ByVal form As FormMain)
+        Answered.ForEach(Sub(dlg) dlg.Dispose())
+        Answered.Clear()
+        AnswerMessage(DialogResult.No)
+        form.Close()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Answers the next file dialog with a path, typed in its file name box.
     ''' </summary>
     Public Sub AnswerFile(ByVal path As String)
