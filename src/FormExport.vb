@@ -31,12 +31,13 @@ Public Class FormExport
     End Sub
 
     Public Sub Execute()
-        Dim objSaveFileDialog As SaveFileDialog = New SaveFileDialog()
-        objSaveFileDialog.Filter = "Mp4 (*.mp4)|*.mp4"
+        Using objSaveFileDialog As SaveFileDialog = New SaveFileDialog()
+            objSaveFileDialog.Filter = "Mp4 (*.mp4)|*.mp4"
 
-        If (objSaveFileDialog.ShowDialog() = DialogResult.OK) Then
-            _export.Generate(objSaveFileDialog.FileName)
-        End If
+            If (objSaveFileDialog.ShowDialog() = DialogResult.OK) Then
+                _export.Generate(objSaveFileDialog.FileName)
+            End If
+        End Using
     End Sub
 
     Private Sub _export_Progress(ByVal percent As Single) Handles _export.Progress

@@ -40,8 +40,9 @@ Public Class FormLogin
 
             Me._bCheckVersion = True
 
-            Dim objFormVersion As FormAppVersion = New FormAppVersion()
-            objFormVersion.ShowDialog()
+            Using objFormVersion As FormAppVersion = New FormAppVersion()
+                objFormVersion.ShowDialog()
+            End Using
 
         End If
 

@@ -126,26 +126,27 @@ Public Class FormMain
         If Not sender Is Nothing Then
             Dim imageFrame As PictureBoxOverlay = CType(sender, PictureBoxOverlay)
             Dim objFrame As BLL.Frame = (CType(imageFrame.Tag, BLL.Frame))
-            Dim formDraw As New FormDraw(_project.Video, objFrame)
-            _currentScene = _project.Scenes.GetSceneByID(objFrame.SceneId)
-            formDraw.Frame = objFrame
-            If (formDraw.ShowDialog() = DialogResult.OK) Then
-                ' The tile's Tag becomes a clone of the edited frame, and the scene is looked up
-                ' again by the frame's SceneId.
-                objFrame = CType(formDraw.Frame.Clone, BLL.Frame)
+            Using formDraw As New FormDraw(_project.Video, objFrame)
                 _currentScene = _project.Scenes.GetSceneByID(objFrame.SceneId)
+                formDraw.Frame = objFrame
+                If (formDraw.ShowDialog() = DialogResult.OK) Then
+                    ' The tile's Tag becomes a clone of the edited frame, and the scene is looked up
+                    ' again by the frame's SceneId.
+                    objFrame = CType(formDraw.Frame.Clone, BLL.Frame)
+                    _currentScene = _project.Scenes.GetSceneByID(objFrame.SceneId)
 
-                imageFrame.Image = (objFrame.Image)
-                imageFrame.Width = GetImageWidth(imageFrame.Image)
-                imageFrame.Height = PnlFrames.Height
-                imageFrame.SizeMode = PictureBoxSizeMode.StretchImage
-                imageFrame.Dock = DockStyle.Left
-                _project.UpdateScene(_currentScene)
-                imageFrame.Tag = objFrame
-                imageFrame.ContextMenuStrip = CtxMenuFrame
-                imageFrame.OverlayText = $"Frame #: {Utilities.FrameNumber2Time(objFrame.FrameNumber, _project.Video.Fps)}{vbCrLf}Scene: {_currentScene.Name}"
-                imageFrame.Invalidate()
-            End If
+                    imageFrame.Image = (objFrame.Image)
+                    imageFrame.Width = GetImageWidth(imageFrame.Image)
+                    imageFrame.Height = PnlFrames.Height
+                    imageFrame.SizeMode = PictureBoxSizeMode.StretchImage
+                    imageFrame.Dock = DockStyle.Left
+                    _project.UpdateScene(_currentScene)
+                    imageFrame.Tag = objFrame
+                    imageFrame.ContextMenuStrip = CtxMenuFrame
+                    imageFrame.OverlayText = $"Frame #: {Utilities.FrameNumber2Time(objFrame.FrameNumber, _project.Video.Fps)}{vbCrLf}Scene: {_currentScene.Name}"
+                    imageFrame.Invalidate()
+                End If
+            End Using
         End If
 
 
@@ -362,22 +363,23 @@ Public Class FormMain
 
         ' Proposes a 60-second scene from the current time; for example, 95,500 ms gives 95.5 s to
         ' 155.5 s.
-        Dim formAddScene As New FormAddScene(_project.Scenes.Count, TimeSpan.FromSeconds(_vlcPlayer.Time / 1000), TimeSpan.FromSeconds((_vlcPlayer.Time / 1000) + 60), _project)
-        If (formAddScene.ShowDialog() = DialogResult.OK) Then
-            Dim objScene As New BLL.Scene(formAddScene.SceneName, formAddScene.SceneStart.TotalSeconds, formAddScene.SceneEnd.TotalSeconds)
+        Using formAddScene As New FormAddScene(_project.Scenes.Count, TimeSpan.FromSeconds(_vlcPlayer.Time / 1000), TimeSpan.FromSeconds((_vlcPlayer.Time / 1000) + 60), _project)
+            If (formAddScene.ShowDialog() = DialogResult.OK) Then
+                Dim objScene As New BLL.Scene(formAddScene.SceneName, formAddScene.SceneStart.TotalSeconds, formAddScene.SceneEnd.TotalSeconds)
 
-            ' On a collision the add dialog is reopened by calling this handler again, which
-            ' repeats the free-user check, until the scene fits or the dialog is cancelled.
-            If CheckSceneCollision(objScene) Then
-                MessageBox.Show("Scene collides with another scene, please make sure the scenes doesn't collide", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                BtnAddScene_Click(sender, e)
-                Exit Sub
+                ' On a collision the add dialog is reopened by calling this handler again, which
+                ' repeats the free-user check, until the scene fits or the dialog is cancelled.
+                If CheckSceneCollision(objScene) Then
+                    MessageBox.Show("Scene collides with another scene, please make sure the scenes doesn't collide", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    BtnAddScene_Click(sender, e)
+                    Exit Sub
+                End If
+
+                _project.Scenes.AddScene(objScene)
+                _objTimeline.Refresh()
+                _currentScene = objScene
             End If
-
-            _project.Scenes.AddScene(objScene)
-            _objTimeline.Refresh()
-            _currentScene = objScene
-        End If
+        End Using
 
     End Sub
 
@@ -415,40 +417,41 @@ Public Class FormMain
 
         If FreeUserLimitationFrames() Then Exit Sub
 
-        Dim formDraw As New FormDraw(_project.Video, _currentTimelineFrame)
-        If (formDraw.ShowDialog() = DialogResult.OK) Then
-            Dim objFrame As BLL.Frame = formDraw.Frame
-            ' The frame number must fall inside a scene, because that scene supplies the frame's
-            ' SceneId and its name in the overlay.
-            Dim objTargetSene As BLL.Scene = GetCurrentScene(objFrame.FrameNumber)
-            objFrame.SceneId = objTargetSene.Id
+        Using formDraw As New FormDraw(_project.Video, _currentTimelineFrame)
+            If (formDraw.ShowDialog() = DialogResult.OK) Then
+                Dim objFrame As BLL.Frame = formDraw.Frame
+                ' The frame number must fall inside a scene, because that scene supplies the frame's
+                ' SceneId and its name in the overlay.
+                Dim objTargetSene As BLL.Scene = GetCurrentScene(objFrame.FrameNumber)
+                objFrame.SceneId = objTargetSene.Id
 
-            Dim newFrame As New PictureBoxOverlay
-            newFrame.Image = formDraw.Frame.Image
-            newFrame.Width = GetImageWidth(newFrame.Image)
-            newFrame.Height = PnlFrames.Height
-            newFrame.SizeMode = PictureBoxSizeMode.StretchImage
-            newFrame.Dock = DockStyle.Left
-            newFrame.Tag = formDraw.Frame
-            newFrame.ContextMenuStrip = CtxMenuFrame
-            PnlFrames.Controls.Add(newFrame)
-            newFrame.BringToFront()
-            newFrame.Tag = formDraw.Frame
-            newFrame.OverlayText = $"Frame #: {Utilities.FrameNumber2Time(objFrame.FrameNumber, _project.Video.Fps)}{vbCrLf}Scene: {objTargetSene.Name}"
-
-
-            'Raise the edit window
-            AddHandler newFrame.DoubleClick, AddressOf ImageFrame_DoubleClick
-            AddHandler newFrame.SelectedFrame, AddressOf ImageFrame_SelectedFrame
-
-            'Add this frame to project object
-            objTargetSene.AddFrame(objFrame)
-            _project.Scenes(objTargetSene.Index).Frames.Refresh()
+                Dim newFrame As New PictureBoxOverlay
+                newFrame.Image = formDraw.Frame.Image
+                newFrame.Width = GetImageWidth(newFrame.Image)
+                newFrame.Height = PnlFrames.Height
+                newFrame.SizeMode = PictureBoxSizeMode.StretchImage
+                newFrame.Dock = DockStyle.Left
+                newFrame.Tag = formDraw.Frame
+                newFrame.ContextMenuStrip = CtxMenuFrame
+                PnlFrames.Controls.Add(newFrame)
+                newFrame.BringToFront()
+                newFrame.Tag = formDraw.Frame
+                newFrame.OverlayText = $"Frame #: {Utilities.FrameNumber2Time(objFrame.FrameNumber, _project.Video.Fps)}{vbCrLf}Scene: {objTargetSene.Name}"
 
 
-            'Sort Controlls
-            SortPanelControlsByTag(PnlFrames)
-        End If
+                'Raise the edit window
+                AddHandler newFrame.DoubleClick, AddressOf ImageFrame_DoubleClick
+                AddHandler newFrame.SelectedFrame, AddressOf ImageFrame_SelectedFrame
+
+                'Add this frame to project object
+                objTargetSene.AddFrame(objFrame)
+                _project.Scenes(objTargetSene.Index).Frames.Refresh()
+
+
+                'Sort Controlls
+                SortPanelControlsByTag(PnlFrames)
+            End If
+        End Using
     End Sub
 
     ''' <summary>
@@ -465,33 +468,34 @@ Public Class FormMain
     End Sub
 
     Private Sub EditSceneToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EditSceneToolStripMenuItem.Click
-        Dim formAddScene As New FormAddScene(_currentScene, _project)
-        If (formAddScene.ShowDialog() = DialogResult.OK) Then
+        Using formAddScene As New FormAddScene(_currentScene, _project)
+            If (formAddScene.ShowDialog() = DialogResult.OK) Then
 
-            If CheckSceneCollision(_currentScene) Then
-                MessageBox.Show("Scene collides with another scene, please make sure the scenes doesn't collide", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                EditSceneToolStripMenuItem_Click(sender, e)
-                Exit Sub
-            End If
-
-            'Check if the scene has frames assigned out of the border
-            Dim objOriginalScene As BLL.Scene = _project.Scenes.GetSceneByID(_currentScene.Id)
-            ' Every existing frame must lie within the new start and end, both inclusive; the
-            ' first one outside stops the edit with nothing applied.
-            For Each Frame In _currentScene.Frames
-                Dim secFrame = Utilities.FrameNumber2Sec(Frame.FrameNumber, _project.Video.Fps)
-                If secFrame > formAddScene.SceneEnd.TotalSeconds Or secFrame < formAddScene.SceneStart.TotalSeconds Then
-                    MessageBox.Show($"The frame at {secFrame} seconds in the scene {_currentScene.Name} is outside the scene's time range. Please modify the scene to accommodate this frame", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If CheckSceneCollision(_currentScene) Then
+                    MessageBox.Show("Scene collides with another scene, please make sure the scenes doesn't collide", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    EditSceneToolStripMenuItem_Click(sender, e)
                     Exit Sub
                 End If
-            Next
 
-            ' The new name and range are written only after both checks have passed.
-            _currentScene.Name = formAddScene.SceneName
-            _currentScene.FromSec = formAddScene.SceneStart.TotalSeconds
-            _currentScene.ToSec = formAddScene.SceneEnd.TotalSeconds
-            _objTimeline.Refresh()
-        End If
+                'Check if the scene has frames assigned out of the border
+                Dim objOriginalScene As BLL.Scene = _project.Scenes.GetSceneByID(_currentScene.Id)
+                ' Every existing frame must lie within the new start and end, both inclusive; the
+                ' first one outside stops the edit with nothing applied.
+                For Each Frame In _currentScene.Frames
+                    Dim secFrame = Utilities.FrameNumber2Sec(Frame.FrameNumber, _project.Video.Fps)
+                    If secFrame > formAddScene.SceneEnd.TotalSeconds Or secFrame < formAddScene.SceneStart.TotalSeconds Then
+                        MessageBox.Show($"The frame at {secFrame} seconds in the scene {_currentScene.Name} is outside the scene's time range. Please modify the scene to accommodate this frame", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Exit Sub
+                    End If
+                Next
+
+                ' The new name and range are written only after both checks have passed.
+                _currentScene.Name = formAddScene.SceneName
+                _currentScene.FromSec = formAddScene.SceneStart.TotalSeconds
+                _currentScene.ToSec = formAddScene.SceneEnd.TotalSeconds
+                _objTimeline.Refresh()
+            End If
+        End Using
     End Sub
 
     Private Sub CtxMnuTimeline_Opening(sender As Object, e As CancelEventArgs) Handles CtxMnuTimeline.Opening
@@ -654,13 +658,15 @@ Public Class FormMain
     End Sub
 
     Private Sub AboutMnuMain_Click(ByVal sender As Object, ByVal e As EventArgs) Handles AboutMnuMain.Click
-        Dim about As New FormAbout
-        about.ShowDialog()
+        Using about As New FormAbout
+            about.ShowDialog()
+        End Using
     End Sub
 
     Private Sub OptionsMnuMain_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OptionsMnuMain.Click
-        Dim options As New FormOptions
-        options.ShowDialog()
+        Using options As New FormOptions
+            options.ShowDialog()
+        End Using
     End Sub
 
     Private Sub LblFPS_Click(sender As Object, e As EventArgs) Handles LblFPS.Click
@@ -668,13 +674,15 @@ Public Class FormMain
     End Sub
 
     Private Sub GenerateStoryMnuMain_Click(sender As Object, e As EventArgs) Handles GenerateStoryMnuMain.Click
-        Dim formExport As New FormExport(_project, True)
-        formExport.ShowDialog()
+        Using formExport As New FormExport(_project, True)
+            formExport.ShowDialog()
+        End Using
     End Sub
 
     Private Sub GenerateVideoMnuMain_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GenerateVideoMnuMain.Click
-        Dim formExport As New FormExport(_project, False)
-        formExport.ShowDialog()
+        Using formExport As New FormExport(_project, False)
+            formExport.ShowDialog()
+        End Using
     End Sub
 
     Private Sub Form_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load

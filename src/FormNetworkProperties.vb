@@ -239,25 +239,27 @@ Public Class FormNetworkProperties
     End Sub
     '===================================================
     Private Sub BtnNodeFillColor_Click(sender As Object, e As EventArgs) Handles BtnNodeFillColor.Click
-        Dim _cdlg As New ColorDialog
-        Dim _cdlgRes = _cdlg.ShowDialog()
+        Using _cdlg As New ColorDialog
+            Dim _cdlgRes = _cdlg.ShowDialog()
 
-        If (_cdlgRes = DialogResult.OK) Then
-            _nodeFillColor = _cdlg.Color
-            BtnNodeFillColor.BackColor = _nodeFillColor
-            Preview()
-        End If
+            If (_cdlgRes = DialogResult.OK) Then
+                _nodeFillColor = _cdlg.Color
+                BtnNodeFillColor.BackColor = _nodeFillColor
+                Preview()
+            End If
+        End Using
     End Sub
     '===================================================
 
     Private Sub BtnNodeBorderColor_Click(sender As Object, e As EventArgs) Handles BtnNodeBorderColor.Click
-        Dim _cdlg As New ColorDialog With {.Color = _nodeBorderColor}
-        Dim _cdlgRes = _cdlg.ShowDialog()
-        If (_cdlgRes = DialogResult.OK) Then
-            _nodeBorderColor = _cdlg.Color
-            BtnNodeBorderColor.BackColor = _nodeBorderColor
-            Preview()
-        End If
+        Using _cdlg As New ColorDialog With {.Color = _nodeBorderColor}
+            Dim _cdlgRes = _cdlg.ShowDialog()
+            If (_cdlgRes = DialogResult.OK) Then
+                _nodeBorderColor = _cdlg.Color
+                BtnNodeBorderColor.BackColor = _nodeBorderColor
+                Preview()
+            End If
+        End Using
     End Sub
     '===================================================
 
@@ -306,13 +308,14 @@ Public Class FormNetworkProperties
     '===================================================
 
     Private Sub BtnConnectionColor_Click(sender As Object, e As EventArgs) Handles BtnConnectionColor.Click
-        Dim _cdlg As New ColorDialog With {.Color = _connectionColor}
-        Dim _cdlgRes = _cdlg.ShowDialog()
-        If (_cdlgRes = DialogResult.OK) Then
-            _connectionColor = _cdlg.Color
-            sender.BackColor = _connectionColor
-            Preview()
-        End If
+        Using _cdlg As New ColorDialog With {.Color = _connectionColor}
+            Dim _cdlgRes = _cdlg.ShowDialog()
+            If (_cdlgRes = DialogResult.OK) Then
+                _connectionColor = _cdlg.Color
+                sender.BackColor = _connectionColor
+                Preview()
+            End If
+        End Using
     End Sub
     '===================================================
 

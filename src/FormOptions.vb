@@ -97,11 +97,12 @@ Public Class FormOptions
     End Sub
 
     Private Sub BtnFontColor_Click(sender As Object, e As EventArgs) Handles BtnFontColor.Click, BtnBorderColor.Click, BtnFillColor.Click, BtnShadowColor.Click, BtnAnchorPointColor.Click
-        Dim Pick = New ColorDialog
-        If Pick.ShowDialog() = DialogResult.OK Then
-            ' One handler serves all five colour buttons; each button's BackColor holds its chosen
-            ' colour, which Save reads back.
-            sender.backColor = Pick.Color
-        End If
+        Using Pick = New ColorDialog
+            If Pick.ShowDialog() = DialogResult.OK Then
+                ' One handler serves all five colour buttons; each button's BackColor holds its chosen
+                ' colour, which Save reads back.
+                sender.backColor = Pick.Color
+            End If
+        End Using
     End Sub
 End Class

@@ -26,6 +26,7 @@ Public Class FormProject
 			Me.Close()
             Application.Exit()
         End If
+        _FormLogin.Dispose()
     End Sub
 
 	Private Sub AddFFmpegToEnvironmentPath()
@@ -129,8 +130,9 @@ Public Class FormProject
     End Sub
     Private Sub AboutMenuItem_Click(sender As Object, e As EventArgs) Handles AboutMenuItem.Click
 
-        Dim frmAbout As New FormAbout
-        frmAbout.ShowDialog()
+        Using frmAbout As New FormAbout
+            frmAbout.ShowDialog()
+        End Using
     End Sub
     Private Sub ExitApplication()
         Application.Exit()
@@ -138,36 +140,38 @@ Public Class FormProject
 
     Private Sub BtnNewProject_Click(sender As Object, e As EventArgs) Handles BtnNewProject.Click
 
-        Dim openFileDialog As New OpenFileDialog()
-        openFileDialog.Filter = "Video files (*.mp4;*.mkv;*.avi;*.mov;*.wmv)|*.mp4;*.mkv;*.avi;*.mov;*.wmv"
-        openFileDialog.Title = "Select Video"
-
         Dim video As String
 
-        If openFileDialog.ShowDialog() = DialogResult.OK Then
-            video = openFileDialog.FileName
-        Else
-            MessageBox.Show("You need to select a video file", "Error")
-            Exit Sub
-        End If
+        Using openFileDialog As New OpenFileDialog()
+            openFileDialog.Filter = "Video files (*.mp4;*.mkv;*.avi;*.mov;*.wmv)|*.mp4;*.mkv;*.avi;*.mov;*.wmv"
+            openFileDialog.Title = "Select Video"
+
+            If openFileDialog.ShowDialog() = DialogResult.OK Then
+                video = openFileDialog.FileName
+            Else
+                MessageBox.Show("You need to select a video file", "Error")
+                Exit Sub
+            End If
+        End Using
 
         LblNoProjects.Text = "Creating project, please wait ..."
-        Dim saveFileDialog As New SaveFileDialog()
-        saveFileDialog.Filter = "NordeNia (*.kd)|*.kd"
-        saveFileDialog.InitialDirectory = My.Settings.APP_PROJECT
+        Using saveFileDialog As New SaveFileDialog()
+            saveFileDialog.Filter = "NordeNia (*.kd)|*.kd"
+            saveFileDialog.InitialDirectory = My.Settings.APP_PROJECT
 
 
-        saveFileDialog.Title = "Save NordeNia Project"
+            saveFileDialog.Title = "Save NordeNia Project"
 
-        If saveFileDialog.ShowDialog() = DialogResult.OK Then
-            _project = New BLL.Project(saveFileDialog.FileName)
-            _project.VideoPath = video
-            ' For example, C:\work\match1.kd gives the name match1.
-            _project.Name = IO.Path.GetFileNameWithoutExtension(saveFileDialog.FileName)
-            _project.Save()
-            _objFrmMain = New FormMain(_project)
-            _objFrmMain.Show()
-        End If
+            If saveFileDialog.ShowDialog() = DialogResult.OK Then
+                _project = New BLL.Project(saveFileDialog.FileName)
+                _project.VideoPath = video
+                ' For example, C:\work\match1.kd gives the name match1.
+                _project.Name = IO.Path.GetFileNameWithoutExtension(saveFileDialog.FileName)
+                _project.Save()
+                _objFrmMain = New FormMain(_project)
+                _objFrmMain.Show()
+            End If
+        End Using
     End Sub
     Private Sub BtnRefresh_Click(sender As Object, e As EventArgs) Handles BtnRefresh.Click
         ' Every child of PnlProjects must be a Label, because the loop casts each control to Label
@@ -186,26 +190,27 @@ Public Class FormProject
 	''' This handler serves both the Open Project label and the menu item.
 	''' </summary>
 	Private Sub OpenProjectMenuItem_Click(sender As Object, e As EventArgs) Handles BtnOpenProject.Click, OpenProjectMenuItem.Click
-		Dim openFileDialog As New OpenFileDialog()
-		openFileDialog.Filter = "NordeNia (*.kd)|*.kd"
-        openFileDialog.InitialDirectory = My.Settings.APP_PROJECT
+		Using openFileDialog As New OpenFileDialog()
+			openFileDialog.Filter = "NordeNia (*.kd)|*.kd"
+            openFileDialog.InitialDirectory = My.Settings.APP_PROJECT
 
-        openFileDialog.Title = "Open NordeNia Project"
+            openFileDialog.Title = "Open NordeNia Project"
 
-		If openFileDialog.ShowDialog() = DialogResult.OK Then
-			' The XML check runs first, so an invalid file shows a message instead of being passed
-			' to Load.
-			If Not Utilities.IsValidXmlFile(openFileDialog.FileName) Then
-				MessageBox.Show("Invalid Project File", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-				Exit Sub
+			If openFileDialog.ShowDialog() = DialogResult.OK Then
+				' The XML check runs first, so an invalid file shows a message instead of being passed
+				' to Load.
+				If Not Utilities.IsValidXmlFile(openFileDialog.FileName) Then
+					MessageBox.Show("Invalid Project File", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+					Exit Sub
+				End If
+
+				_project = New BLL.Project()
+				_project.Load(openFileDialog.FileName, True)
+
+                _objFrmMain = New FormMain(_project)
+                _objFrmMain.Show()
+
 			End If
-
-			_project = New BLL.Project()
-			_project.Load(openFileDialog.FileName, True)
-
-            _objFrmMain = New FormMain(_project)
-            _objFrmMain.Show()
-
-		End If
+		End Using
 	End Sub
 End Class

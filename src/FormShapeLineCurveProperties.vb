@@ -201,13 +201,14 @@ Public Class FormShapeLineCurveProperties
 
     End Sub
     Private Sub BtnBorderColor_Click(sender As Object, e As EventArgs) Handles BtnBorderColor.Click
-        Dim objColorDialog As New ColorDialog
-        If objColorDialog.ShowDialog() = DialogResult.OK Then
-            _borderColor = objColorDialog.Color
-            BtnBorderColor.BackColor = _borderColor
+        Using objColorDialog As New ColorDialog
+            If objColorDialog.ShowDialog() = DialogResult.OK Then
+                _borderColor = objColorDialog.Color
+                BtnBorderColor.BackColor = _borderColor
 
-            Preview()
-        End If
+                Preview()
+            End If
+        End Using
     End Sub
 
     Private Sub TrkBorderWidth_Scroll(sender As Object, e As EventArgs) Handles TrkBorderWidth.Scroll
@@ -278,12 +279,13 @@ Public Class FormShapeLineCurveProperties
     End Sub
 
     Private Sub BtnShadowColor_Click(sender As Object, e As EventArgs) Handles BtnShadowColor.Click
-        Dim objColorDialog As New ColorDialog
-        If objColorDialog.ShowDialog() = DialogResult.OK Then
-            _shadowColor = objColorDialog.Color
-            BtnShadowColor.BackColor = _shadowColor
-            Preview()
-        End If
+        Using objColorDialog As New ColorDialog
+            If objColorDialog.ShowDialog() = DialogResult.OK Then
+                _shadowColor = objColorDialog.Color
+                BtnShadowColor.BackColor = _shadowColor
+                Preview()
+            End If
+        End Using
     End Sub
 
 

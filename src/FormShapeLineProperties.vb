@@ -171,12 +171,13 @@ Public Class FormShapeLineProperties
     End Sub
 
     Private Sub BtnBorderColor_Click(sender As Object, e As EventArgs) Handles BtnBorderColor.Click
-        Dim colorDlg = New ColorDialog()
-        If colorDlg.ShowDialog() = DialogResult.OK Then
-            _borderColor = colorDlg.Color
-            BtnBorderColor.BackColor = _borderColor
-            Preview()
-        End If
+        Using colorDlg = New ColorDialog()
+            If colorDlg.ShowDialog() = DialogResult.OK Then
+                _borderColor = colorDlg.Color
+                BtnBorderColor.BackColor = _borderColor
+                Preview()
+            End If
+        End Using
     End Sub
 
     Private Sub TrkBorderWidth_Scroll(sender As Object, e As EventArgs) Handles TrkBorderWidth.Scroll

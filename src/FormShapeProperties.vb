@@ -176,26 +176,28 @@ Public Class FormShapeProperties
     End Sub
 
     Private Sub BtnFillColor_Click(sender As Object, e As EventArgs) Handles BtnFillColor.Click
-        Dim dlg As New ColorDialog
+        Using dlg As New ColorDialog
 
-        If dlg.ShowDialog() = DialogResult.OK Then
+            If dlg.ShowDialog() = DialogResult.OK Then
 
-            _fillColor = dlg.Color
-            BtnFillColor.BackColor = _fillColor
+                _fillColor = dlg.Color
+                BtnFillColor.BackColor = _fillColor
 
-            Preview()
-        End If
+                Preview()
+            End If
+        End Using
     End Sub
 
     Private Sub BtnBorderColor_Click(sender As Object, e As EventArgs) Handles BtnBorderColor.Click
-        Dim dlg As New ColorDialog
+        Using dlg As New ColorDialog
 
-        If dlg.ShowDialog() = DialogResult.OK Then
-            _borderColor = dlg.Color
-            BtnBorderColor.BackColor = _borderColor
+            If dlg.ShowDialog() = DialogResult.OK Then
+                _borderColor = dlg.Color
+                BtnBorderColor.BackColor = _borderColor
 
-            Preview()
-        End If
+                Preview()
+            End If
+        End Using
     End Sub
 
     Private Sub TrkBorderWidth_Scroll(sender As Object, e As EventArgs) Handles TrkBorderWidth.Scroll

@@ -275,21 +275,23 @@ Public Class FormText
 
     Private Sub BtnFontColor_Click(sender As Object, e As EventArgs) Handles BtnFontColor.Click
 
-        Dim cd As New ColorDialog()
-        If cd.ShowDialog() = DialogResult.OK Then
-            ' On cancel the colour is unchanged, but the preview is still refreshed.
-            _currentFontColor = cd.Color
-        End If
+        Using cd As New ColorDialog()
+            If cd.ShowDialog() = DialogResult.OK Then
+                ' On cancel the colour is unchanged, but the preview is still refreshed.
+                _currentFontColor = cd.Color
+            End If
+        End Using
 
         UpdateUI()
     End Sub
 
     Private Sub BtnOpacity_Click(sender As Object, e As EventArgs) Handles BtnOpacity.Click
-        Dim form As New FormProperty(FormProperty.PropertyTypes.OPACITY, _currentFontOpacity)
-        If form.ShowDialog() = DialogResult.OK Then
+        Using form As New FormProperty(FormProperty.PropertyTypes.OPACITY, _currentFontOpacity)
+            If form.ShowDialog() = DialogResult.OK Then
 
-            _currentFontOpacity = form.Value
-        End If
+                _currentFontOpacity = form.Value
+            End If
+        End Using
 
         UpdateUI()
     End Sub

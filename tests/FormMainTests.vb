@@ -144,6 +144,31 @@ Public Class FormMainTests
     End Sub
 
     ''' <summary>
+    ''' A dialog that showed a message and was cancelled is let go; collecting it does not end
+    ''' the program.
+    ''' </summary>
+    <Fact>
+    Public Sub AnsweredDialogsAreCollectedSafely()
+        AppFixture.SignInTestUser().ScenesAllowed = 3
+        Dim objProject = ProjectTests.MakeProject("collect")
+        Dim form = OpenMain(objProject)
+        AnswerDialog(Of FormAddScene)(Sub(dlg)
+                                          dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:18"
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:19"
+                                          AnswerMessage(DialogResult.OK)
+                                          CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
+                                          dlg.DialogResult = DialogResult.Cancel
+                                      End Sub)
+        Click(form, "BtnAddScene")
+        For i As Integer = 1 To 3
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
+        Next
+        Assert.Equal(2, objProject.Scenes.Count)
+        CloseMain(form)
+    End Sub
+
+    ''' <summary>
     ''' A right click picks the scene; editing keeps its frames inside it, and deleting takes the
     ''' scene and its frame tiles away.
     ''' </summary>

@@ -6,12 +6,6 @@ Imports System.Reflection
 ''' </summary>
 Public Module UserActions
 
-    ''' <summary>
-    ''' The dialogs answered so far. The program leaves some undisposed, and Mono's finalizer of a
-    ''' form whose owner is gone throws, so the tests dispose them while the owner lives.
-    ''' </summary>
-    Public ReadOnly Answered As New List(Of Form)
-
     Public Sub Click(ByVal form As Form, ByVal name As String)
         Dim found As Control() = form.Controls.Find(name, True)
         If found.Length > 0 Then
@@ -50,7 +44,6 @@ Public Module UserActions
                       Dim dlg = Application.OpenForms.OfType(Of T)().LastOrDefault()
                       If dlg Is Nothing OrElse Not dlg.Visible OrElse Not dlg.Modal Then Exit Sub
                       RemoveHandler Application.Idle, handler
-                      Answered.Add(dlg)
                       answer(dlg)
                   End Sub
         AddHandler Application.Idle, handler
@@ -72,8 +65,6 @@ Public Module UserActions
     ''' Closes a FormMain, which asks whether to save; the answer is No.
     ''' </summary>
     Public Sub CloseMain(ByVal form As FormMain)
-        Answered.ForEach(Sub(dlg) dlg.Dispose())
-        Answered.Clear()
         AnswerMessage(DialogResult.No)
         form.Close()
         Application.DoEvents()
