@@ -532,6 +532,15 @@ Public Class FormMain
         MessageBox.Show("Project Saves Succesfully", "Congratulations", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
+    Private Sub SaveAsMnuMain_Click(sender As Object, e As EventArgs) Handles SaveAsMnuMain.Click
+        Using saveFileDialog As New SaveFileDialog With {.Filter = "NordeNia (*.kd)|*.kd", .InitialDirectory = My.Settings.APP_PROJECT}
+            If saveFileDialog.ShowDialog() <> DialogResult.OK Then Exit Sub
+            _project.XmlPath = saveFileDialog.FileName
+            _project.Name = IO.Path.GetFileNameWithoutExtension(saveFileDialog.FileName)
+        End Using
+        SaveToolStripMenuItem_Click(sender, e)
+    End Sub
+
     Private Sub DeleteSceneMnuTimeline_Click(sender As Object, e As EventArgs) Handles DeleteSceneMnuTimeline.Click
 
 

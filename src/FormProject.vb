@@ -138,7 +138,7 @@ Public Class FormProject
         Application.Exit()
     End Sub
 
-    Private Sub BtnNewProject_Click(sender As Object, e As EventArgs) Handles BtnNewProject.Click
+    Private Sub BtnNewProject_Click(sender As Object, e As EventArgs) Handles BtnNewProject.Click, NewProjectMenuItem.Click
 
         Dim video As String
 

@@ -14,11 +14,6 @@ Public Class FormMainTests
         Return form
     End Function
 
-    Private Shared Sub MenuClick(ByVal form As Form, ByVal name As String)
-        CType(Member(form, name), ToolStripItem).PerformClick()
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>
     ''' A click on the timeline at a time in seconds, on the scene bar.
     ''' </summary>
@@ -253,20 +248,37 @@ Public Class FormMainTests
         CloseMain(form)
     End Sub
 
+    ''' <summary>
+    ''' Save writes the project to its file; Save As writes it to the file the user picks, under
+    ''' that file's name, and the window goes on with it.
+    ''' </summary>
     <Fact>
-    Public Sub SaveWritesTheProjectThatReopens()
+    Public Sub SaveAndSaveAsWriteTheProjectThatReopens()
         AppFixture.SignInTestUser()
         Dim objProject = ProjectTests.MakeProject("save")
-        File.Delete(objProject.XmlPath)
+        Dim saved As String = objProject.XmlPath
+        File.Delete(saved)
         Dim form = OpenMain(objProject)
         AnswerMessage(DialogResult.OK)
         MenuClick(form, "SaveMnuMain")
-        CloseMain(form)
 
-        Dim objLoaded As New Project()
-        objLoaded.Load(objProject.XmlPath, True)
-        Assert.Equal(2, objLoaded.Scenes.Count)
-        Assert.Equal({"ShapeRectangle", "ShapeLine"}, objLoaded.Scenes(0).Frames(0).Shapes.Select(Function(s) s.GetType().Name))
+        Dim copy As String = Path.Combine(AppFixture.Folder, "save copy.kd")
+        File.Delete(copy)
+        AnswerDialog(Of Form)(Sub(dlg)
+                                  AnswerMessage(DialogResult.OK)
+                                  TypeFile(dlg, copy)
+                              End Sub)
+        MenuClick(form, "SaveAsMnuMain")
+        CloseMain(form)
+        Assert.Equal(copy, objProject.XmlPath)
+
+        For Each file As String In {saved, copy}
+            Dim objLoaded As New Project()
+            objLoaded.Load(file, True)
+            Assert.Equal(Path.GetFileNameWithoutExtension(file), objLoaded.Name)
+            Assert.Equal(2, objLoaded.Scenes.Count)
+            Assert.Equal({"ShapeRectangle", "ShapeLine"}, objLoaded.Scenes(0).Frames(0).Shapes.Select(Function(s) s.GetType().Name))
+        Next
     End Sub
 
     ''' <summary>

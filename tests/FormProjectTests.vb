@@ -58,7 +58,7 @@ Public Class FormProjectTests
     End Sub
 
     <Fact>
-    Public Sub NewProjectFromAVideoAndOpenProjectFromTheDialog()
+    Public Sub NewProjectFromTheMenuAndOpenProjectFromTheDialog()
         Directory.CreateDirectory(Folder)
         Dim kd As String = Path.Combine(Folder, "fresh.kd")
         File.Delete(kd)
@@ -66,10 +66,9 @@ Public Class FormProjectTests
 
         AnswerDialog(Of Form)(Sub(dlg)
                                   AnswerFile(kd)
-                                  dlg.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = AppFixture.VideoPath
-                                  dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                                  TypeFile(dlg, AppFixture.VideoPath)
                               End Sub)
-        Raise(form.Controls.Find("BtnNewProject", True)(0), "OnClick")
+        MenuClick(form, "NewProjectMenuItem")
         Dim objNew = CloseOpened(form)
         Assert.Equal("fresh", objNew.Name)
         Assert.Equal(500, objNew.Video.FrameCount)

@@ -18,6 +18,14 @@ Public Module UserActions
     End Sub
 
     ''' <summary>
+    ''' Clicks one of the form's menu items.
+    ''' </summary>
+    Public Sub MenuClick(ByVal form As Form, ByVal name As String)
+        CType(Member(form, name), ToolStripItem).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Raises a mouse event (Down, Up, Move, DoubleClick, Enter...) on a control through its own
     ''' handler.
     ''' </summary>
@@ -74,10 +82,15 @@ Public Module UserActions
     ''' Answers the next file dialog with a path, typed in its file name box.
     ''' </summary>
     Public Sub AnswerFile(ByVal path As String)
-        AnswerDialog(Of Form)(Sub(dlg)
-                                  dlg.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = path
-                                  dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
-                              End Sub)
+        AnswerDialog(Of Form)(Sub(dlg) TypeFile(dlg, path))
+    End Sub
+
+    ''' <summary>
+    ''' Types a path in an open file dialog's file name box and accepts it.
+    ''' </summary>
+    Public Sub TypeFile(ByVal dlg As Form, ByVal path As String)
+        dlg.Controls.OfType(Of ComboBox)().Last(Function(c) c.GetType() Is GetType(ComboBox)).Text = path
+        dlg.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
     End Sub
 
     ''' <summary>
