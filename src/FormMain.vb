@@ -288,7 +288,7 @@ Public Class FormMain
     End Sub
 
     Private Sub BtnLastFrame_Click(sender As Object, e As EventArgs) Handles BtnLastFrame.Click
-        _vlcPlayer.VlcMediaPlayer.Position = _vlcPlayer.VlcMediaPlayer.Length
+        _vlcPlayer.VlcMediaPlayer.Position = 1
         UpdateUI()
     End Sub
 

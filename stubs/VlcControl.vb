@@ -77,6 +77,7 @@ Namespace Vlc.DotNet.Core
         End Property
 
         Public Sub Play()
+            If _player.State = VLCState.Ended Then _player.Stop()
             _player.Play()
         End Sub
 

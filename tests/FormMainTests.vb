@@ -56,6 +56,11 @@ Public Class FormMainTests
         Assert.True(WaitFor(Function() player.Audio.Volume = 100))
         Click(form, "BtnVolume")
         Assert.True(WaitFor(Function() player.Audio.Volume = 0))
+        Click(form, "BtnPlayPause")
+        Click(form, "BtnLastFrame")
+        Assert.True(WaitFor(Function() player.Time >= player.Length AndAlso Not player.IsPlaying))
+        Click(form, "BtnPlayPause")
+        Assert.True(WaitFor(Function() player.IsPlaying))
         CloseMain(form)
     End Sub
 
