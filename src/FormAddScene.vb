@@ -76,8 +76,8 @@ Public Class FormAddScene
     Private Sub UpdateUI()
         TxtSceneName.Text = _name
         ' Only hours, minutes and seconds are shown; days and fractions of a second are dropped.
-        TxtSceneFrom.Text = String.Format("{0}:{1}:{2})", _tmStart.Hours.ToString("00"), _tmStart.Minutes.ToString("00"), _tmStart.Seconds.ToString("00"))
-        TxtSceneEnd.Text = String.Format("{0}:{1}:{2})", _tmEnd.Hours.ToString("00"), _tmEnd.Minutes.ToString("00"), _tmEnd.Seconds.ToString("00"))
+        TxtSceneFrom.Text = String.Format("{0}:{1}:{2}", _tmStart.Hours.ToString("00"), _tmStart.Minutes.ToString("00"), _tmStart.Seconds.ToString("00"))
+        TxtSceneEnd.Text = String.Format("{0}:{1}:{2}", _tmEnd.Hours.ToString("00"), _tmEnd.Minutes.ToString("00"), _tmEnd.Seconds.ToString("00"))
 
     End Sub
 

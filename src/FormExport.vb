@@ -58,7 +58,8 @@ Public Class FormExport
 
     Private Sub FormExport_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Execute()
-        Me.DialogResult = DialogResult.OK
+        ' Only a completed export answers OK; a cancelled or failed one answers Cancel.
+        If Me.DialogResult <> DialogResult.OK Then Me.DialogResult = DialogResult.Cancel
         Me.Close()
     End Sub
 End Class

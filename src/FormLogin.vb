@@ -85,25 +85,29 @@ Public Class FormLogin
 
         Me._bInternetConnected = Utilities.IsConnectedToInternet()
 
-        If (Not Me._bInternetConnected) Then
-            Me.LblErrorMessage.Text = $"Check your internet connection"
-            Me.LblErrorMessage.Visible = True
-            Me.BtnLogin.Enabled = False
-            Exit Sub
-        End If
+        ' The ping runs on the timer's thread; the controls are changed on the form's own.
+        Me.Invoke(Sub()
+                      If (Not Me._bInternetConnected) Then
+                          Me.LblErrorMessage.Text = $"Check your internet connection"
+                          Me.LblErrorMessage.Visible = True
+                          Me.BtnLogin.Enabled = False
+                          Exit Sub
+                      End If
 
-        Me.BtnLogin.Enabled = True
-        Me.LblErrorMessage.Visible = False
-        Me.LblErrorMessage.Text = ""
+                      Me.BtnLogin.Enabled = True
+                      Me.LblErrorMessage.Visible = False
+                      Me.LblErrorMessage.Text = ""
 
-        Me._tmr.Stop()
+                      Me._tmr.Stop()
+                  End Sub)
 
     End Sub
 
     Private Sub FormRegisteration_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         My.Settings.USERNAME = Me.TxtUsername.Text
-        My.Settings.PASSWORD = Me.TxtPassword.Text
+        ' The password is not kept in the settings file on disk.
+        My.Settings.PASSWORD = ""
         My.Settings.LASTLOGIN = DateTime.UtcNow
         My.Settings.Save()
 

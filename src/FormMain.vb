@@ -25,8 +25,8 @@ Public Class FormMain
 
     Public Sub New()
         MyBase.New()
-        ' The TimeChanged handler writes to labels, the trackbar and the timeline directly; this
-        ' switch stops WinForms from throwing when that happens off the UI thread.
+        ' The seek tasks reach the player control off the UI thread; this switch stops WinForms
+        ' from throwing when that happens.
         Control.CheckForIllegalCrossThreadCalls = False
         InitializeComponent()
         Init()
@@ -184,6 +184,11 @@ Public Class FormMain
         ' Once closing has begun, ticks skip the controls being torn down.
         If _bClosing Then Exit Sub
         Try
+            ' The player raises this on its own thread; the controls are changed on the form's.
+            If InvokeRequired Then
+                BeginInvoke(New Action(Sub() _vlcPlayer_TimeChanged(sender, e)))
+                Exit Sub
+            End If
             'Update current time
             Dim objCurrentTime As TimeSpan = TimeSpan.FromMilliseconds(e.NewTime)
             Dim intSec As Integer = objCurrentTime.TotalSeconds
@@ -309,6 +314,7 @@ Public Class FormMain
     '*******************EVENTS FROM TIMELINE*********************
     Private Sub _objTimeline_SceneMouseDownRightClick(ByVal objScene As BLL.Scene) Handles _objTimeline.SceneMouseDownRightClick
         EditSceneToolStripMenuItem.Visible = True
+        DeleteSceneMnuTimeline.Visible = True
         EditSceneToolStripMenuItem.Text = $"Edit {objScene.Name}"
         _currentScene = _project.Scenes.GetSceneByID(objScene.Id)
         _currentScene = objScene
@@ -323,6 +329,7 @@ Public Class FormMain
     Private Sub _objTimeline_TimelineMouseClickRightClick(ByVal dblCanvasPosition As Double, ByVal dblMovePosition As Double, ByVal boolCanAddFrame As Boolean) Handles _objTimeline.TimelineMouseRightClick
 
         EditSceneToolStripMenuItem.Visible = False
+        DeleteSceneMnuTimeline.Visible = False
         ' Kept for UpdateUI, which shows or hides Add Frame when the timeline context menu opens.
         _boolCanAddFrame = boolCanAddFrame
 
@@ -423,6 +430,10 @@ Public Class FormMain
                 ' The frame number must fall inside a scene, because that scene supplies the frame's
                 ' SceneId and its name in the overlay.
                 Dim objTargetSene As BLL.Scene = GetCurrentScene(objFrame.FrameNumber)
+                If objTargetSene Is Nothing Then
+                    MessageBox.Show("The frame is outside every scene, please add it inside a scene", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
+                End If
                 objFrame.SceneId = objTargetSene.Id
 
                 Dim newFrame As New PictureBoxOverlay
@@ -445,7 +456,7 @@ Public Class FormMain
 
                 'Add this frame to project object
                 objTargetSene.AddFrame(objFrame)
-                _project.Scenes(objTargetSene.Index).Frames.Refresh()
+                objTargetSene.Frames.Refresh()
 
 
                 'Sort Controlls
@@ -471,7 +482,9 @@ Public Class FormMain
         Using formAddScene As New FormAddScene(_currentScene, _project)
             If (formAddScene.ShowDialog() = DialogResult.OK) Then
 
-                If CheckSceneCollision(_currentScene) Then
+                ' The new range is checked, under the scene's own Id so that its old range is not in
+                ' the way.
+                If CheckSceneCollision(New BLL.Scene(formAddScene.SceneName, formAddScene.SceneStart.TotalSeconds, formAddScene.SceneEnd.TotalSeconds) With {.Id = _currentScene.Id}) Then
                     MessageBox.Show("Scene collides with another scene, please make sure the scenes doesn't collide", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     EditSceneToolStripMenuItem_Click(sender, e)
                     Exit Sub
@@ -608,10 +621,10 @@ Public Class FormMain
 
     Private Function CheckSceneCollision(ByVal objScene As BLL.Scene) As Boolean
         For Each otherScene In _project.Scenes
-            ' A scene collides only when its start or end falls strictly inside another scene;
-            ' touching ends do not count.
-            If objScene.FromSec < otherScene.ToSec And objScene.FromSec > otherScene.FromSec Then Return True
-            If objScene.ToSec > otherScene.FromSec And objScene.ToSec < otherScene.ToSec Then Return True
+            ' A scene collides when the two ranges overlap, enclosing or equal ones included;
+            ' touching ends do not count, and a scene does not collide with itself.
+            If otherScene.Id = objScene.Id Then Continue For
+            If objScene.FromSec < otherScene.ToSec And objScene.ToSec > otherScene.FromSec Then Return True
 
         Next
         Return False

@@ -383,12 +383,13 @@ Public Class FormNetworkProperties
 
     Private Sub TxtStartTime_TextChanged(sender As Object, e As EventArgs) Handles TxtStartTime.TextChanged, TxtEndTime.TextChanged
 
-        ' Non-numeric text keeps the previous value. IsNumeric accepts decimals, and assigning to
-        ' Integer rounds half to even, so "2.5" stores 2 and "3.5" stores 4.
-        If (IsNumeric(TxtStartTime.Text)) Then
+        ' Non-numeric text, or a number past the Integer range, keeps the previous value. IsNumeric
+        ' accepts decimals, and assigning to Integer rounds half to even, so "2.5" stores 2 and
+        ' "3.5" stores 4.
+        If IsNumeric(TxtStartTime.Text) AndAlso Math.Abs(CDbl(TxtStartTime.Text)) < Integer.MaxValue Then
             _startTime = TxtStartTime.Text
         End If
-        If (IsNumeric(TxtEndTime.Text)) Then
+        If IsNumeric(TxtEndTime.Text) AndAlso Math.Abs(CDbl(TxtEndTime.Text)) < Integer.MaxValue Then
             _endTime = TxtEndTime.Text
         End If
 

@@ -41,10 +41,11 @@ Public Class FormOptions
     End Sub
 
     Private Sub InitFonts()
-        Dim FontFamilies As New Drawing.Text.InstalledFontCollection
-        For Each FontFamily As Drawing.FontFamily In FontFamilies.Families
-            CmbFontName.Items.Add(FontFamily.Name)
-        Next
+        Using FontFamilies As New Drawing.Text.InstalledFontCollection
+            For Each FontFamily As Drawing.FontFamily In FontFamilies.Families
+                CmbFontName.Items.Add(FontFamily.Name)
+            Next
+        End Using
     End Sub
 
     Private Sub InitFontStyle()
@@ -72,7 +73,9 @@ Public Class FormOptions
         My.Settings.U_TEXT_FONT_OPACITY = TrkFontOpacity.Value
         My.Settings.U_TEXT_FONT_COLOR = BtnFontColor.BackColor
         My.Settings.U_TEXT_FONT_NAME = CmbFontName.Text
-        My.Settings.U_TEXT_FONT_SIZE = CInt(CmbFontSize.Text)
+        ' A size that is not a whole number, or none at all, keeps the saved size.
+        Dim intFontSize As Integer
+        If Integer.TryParse(CmbFontSize.Text, intFontSize) Then My.Settings.U_TEXT_FONT_SIZE = intFontSize
         ' On a failed parse TryParse yields the default value, so the setting becomes Regular; the
         ' match ignores case.
         [Enum].TryParse(Of Drawing.FontStyle)(CmbFontStyle.Text, True, My.Settings.U_TEXT_FONT_STYLE)

@@ -67,14 +67,6 @@ Public Class FormProject
 
         Dim projects As New List(Of BLL.Project)
 
-        ' Visibility depends on the count of all files in the folder, not just those that pass the
-        ' XML check below.
-        If xmlFiles.Count() = 0 Then
-            LblNoProjects.Visible = True
-        Else
-            LblNoProjects.Visible = False
-        End If
-
         Dim i As Integer = 0
 
         For Each xmlFile In xmlFiles
@@ -107,6 +99,13 @@ Public Class FormProject
 
             End If
         Next
+
+        ' The notice shows when no file in the folder passed the XML check.
+        If i = 0 Then
+            LblNoProjects.Visible = True
+        Else
+            LblNoProjects.Visible = False
+        End If
     End Sub
 
     Private Sub LblProject_Click(sender As Object, e As EventArgs)
@@ -180,9 +179,14 @@ Public Class FormProject
             RemoveHandler ctl.Click, AddressOf LblProject_Click
         Next
         ' Clear also removes LblNoProjects, so it is added back before Initialize sets its
-        ' visibility and rebuilds the links.
+        ' visibility and rebuilds the links. The old links and their fonts are let go.
+        Dim lstOldLinks = PnlProjects.Controls.Cast(Of Control)().Where(Function(c) c IsNot LblNoProjects).ToList()
         PnlProjects.Controls.Clear()
         PnlProjects.Controls.Add(LblNoProjects)
+        For Each ctl In lstOldLinks
+            ctl.Font.Dispose()
+            ctl.Dispose()
+        Next
         Initialize()
     End Sub
 

@@ -257,15 +257,16 @@ Public Class FormShapeLineCurveProperties
     End Function
 
     ''' <summary>
-    ''' Shared by both boxes. Text that is not numeric keeps the last good value and shows no error.
+    ''' Shared by both boxes. Text that is not numeric, or a number past the Integer range, keeps
+    ''' the last good value and shows no error.
     ''' A decimal is rounded to even on assignment, so "2.5" gives 2 and "3.5" gives 4.
     ''' </summary>
     Private Sub TxtStartTime_TextChanged(sender As Object, e As EventArgs) Handles TxtEndTime.TextChanged, TxtStartTime.TextChanged
-        If IsNumeric(TxtStartTime.Text) Then
+        If IsNumeric(TxtStartTime.Text) AndAlso Math.Abs(CDbl(TxtStartTime.Text)) < Integer.MaxValue Then
             _startTime = TxtStartTime.Text
         End If
 
-        If IsNumeric(TxtEndTime.Text) Then
+        If IsNumeric(TxtEndTime.Text) AndAlso Math.Abs(CDbl(TxtEndTime.Text)) < Integer.MaxValue Then
             _endTime = TxtEndTime.Text
         End If
 

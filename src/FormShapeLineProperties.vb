@@ -223,15 +223,15 @@ Public Class FormShapeLineProperties
     End Function
 
     ''' <summary>
-    ''' This handles both boxes. Non-numeric text keeps the last parsed value, so the check compares
-    ''' against it. CInt rounds, e.g. "2.5" gives 2.
+    ''' This handles both boxes. Non-numeric text, or a number past the Integer range, keeps the
+    ''' last parsed value, so the check compares against it. CInt rounds, e.g. "2.5" gives 2.
     ''' </summary>
     Private Sub TxtStartTime_TextChanged(sender As Object, e As EventArgs) Handles TxtStartTime.TextChanged, TxtEndTime.TextChanged
-        If IsNumeric(TxtStartTime.Text) Then
+        If IsNumeric(TxtStartTime.Text) AndAlso Math.Abs(CDbl(TxtStartTime.Text)) < Integer.MaxValue Then
             _startTime = CInt(TxtStartTime.Text)
         End If
 
-        If IsNumeric(TxtEndTime.Text) Then
+        If IsNumeric(TxtEndTime.Text) AndAlso Math.Abs(CDbl(TxtEndTime.Text)) < Integer.MaxValue Then
             _endTime = CInt(TxtEndTime.Text)
         End If
 

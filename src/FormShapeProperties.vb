@@ -286,12 +286,13 @@ Public Class FormShapeProperties
     Private Sub TxtStartTime_TextChanged(sender As Object, e As EventArgs) Handles TxtStartTime.TextChanged, TxtEndTime.TextChanged
 
 
-        ' Text that is not numeric keeps the last valid value. CInt rounds, so "2.5" becomes 2.
-        If IsNumeric(TxtStartTime.Text) Then
+        ' Text that is not numeric, or a number past the Integer range, keeps the last valid value.
+        ' CInt rounds, so "2.5" becomes 2.
+        If IsNumeric(TxtStartTime.Text) AndAlso Math.Abs(CDbl(TxtStartTime.Text)) < Integer.MaxValue Then
             _startTime = CInt(TxtStartTime.Text)
         End If
 
-        If IsNumeric(TxtEndTime.Text) Then
+        If IsNumeric(TxtEndTime.Text) AndAlso Math.Abs(CDbl(TxtEndTime.Text)) < Integer.MaxValue Then
             _endTime = CInt(TxtEndTime.Text)
         End If
 

@@ -225,9 +225,10 @@ Public Class FormText
 
     Private Sub FontSizeCustom_Clicked(sender As Object, e As EventArgs)
         Dim fontSize As String = InputBox("Enter Font Size", "Font Size")
-        ' Cancel returns an empty string, which fails IsNumeric and keeps the size. A decimal like
-        ' "10.5" is rounded to an Integer (10).
-        If IsNumeric(fontSize) Then
+        ' Cancel returns an empty string, which fails IsNumeric and keeps the size, as does a size
+        ' that is not above 0 or is past the Integer range. A decimal like "10.5" is rounded to an
+        ' Integer (10).
+        If IsNumeric(fontSize) AndAlso CDbl(fontSize) > 0 AndAlso CDbl(fontSize) < Integer.MaxValue Then
             _currentFontSize = fontSize
         End If
         UpdateUI()
@@ -262,11 +263,14 @@ Public Class FormText
             _currentFontSize = 12
         End If
 
+        ' The font of the last update is let go once the box shows the new one.
+        Dim objOldFont As Font = _currentFont
         _currentFont = New Font(_currentFontFamily, _currentFontSize, _currentFontStyle)
 
         ' Opacity is the alpha channel and must be 0 to 255, or FromArgb throws.
         TxtMain.ForeColor = Color.FromArgb(_currentFontOpacity, _currentFontColor)
         TxtMain.Font = _currentFont
+        If objOldFont IsNot Nothing Then objOldFont.Dispose()
         ' This raises TextChanged, which writes the same value back to _currentText.
         TxtMain.Text = _currentText
 

@@ -33,22 +33,24 @@ Public Class PictureBoxOverlay
 		If _overlay Then
 			Dim opacity As Integer = 128 ' Adjust the opacity level as needed
 			Dim overlayColor As Color = Color.FromArgb(opacity, Color.Yellow)
-			Dim overlayBrush As New SolidBrush(overlayColor)
-			e.Graphics.FillRectangle(overlayBrush, ClientRectangle)
+			Using overlayBrush As New SolidBrush(overlayColor)
+				e.Graphics.FillRectangle(overlayBrush, ClientRectangle)
+			End Using
 
 			If Not String.IsNullOrEmpty(_strOverlayText) Then
 				' The font is 3% of the width, so a 200 px width gives size 6. Widths under 17
-				' give 0, which Font rejects.
-				Dim fontSize As Integer = 0.03 * ClientRectangle.Width
-				Dim fontFamily As New Font("Calibri", fontSize, FontStyle.Italic Or FontStyle.Bold) ' Choose a suitable font
-				Dim textSize = e.Graphics.MeasureString(_strOverlayText, fontFamily)
+				' would give 0, which Font rejects, so the size is at least 1.
+				Dim fontSize As Integer = Math.Max(1, 0.03 * ClientRectangle.Width)
+				Using fontFamily As New Font("Calibri", fontSize, FontStyle.Italic Or FontStyle.Bold) ' Choose a suitable font
+					Dim textSize = e.Graphics.MeasureString(_strOverlayText, fontFamily)
 
-				' Calculate the coordinates to center the text
-				Dim x As Single = (ClientRectangle.Width - textSize.Width) / 2
-				Dim y As Single = (ClientRectangle.Height - textSize.Height) / 2
+					' Calculate the coordinates to center the text
+					Dim x As Single = (ClientRectangle.Width - textSize.Width) / 2
+					Dim y As Single = (ClientRectangle.Height - textSize.Height) / 2
 
-				' Draw the text using the calculated coordinates
-				e.Graphics.DrawString(_strOverlayText, fontFamily, Brushes.Black, x, y)
+					' Draw the text using the calculated coordinates
+					e.Graphics.DrawString(_strOverlayText, fontFamily, Brushes.Black, x, y)
+				End Using
 			End If
 		End If
 	End Sub

@@ -75,6 +75,8 @@ Public Class Utilities
         Dim destRect = New RectangleF(0, 0, 1002, 565)
         Dim units = GraphicsUnit.Pixel
         g.DrawImage(_bgImage, x, y, destRect, units)
+        ' Only the resized copy is let go here.
+        _bgImage.Dispose()
     End Sub
 
     ''' <summary>
@@ -123,13 +125,14 @@ Public Class Utilities
     Public Shared Function IsConnectedToInternet() As Boolean
         If My.Computer.Network.IsAvailable Then
             Try
-                Dim ping = New System.Net.NetworkInformation.Ping()
-                Dim reply = ping.Send("google.com", 2000)
-                If reply.Status = IPStatus.Success Then
-                    Return True
-                Else
-                    Return False
-                End If
+                Using ping = New System.Net.NetworkInformation.Ping()
+                    Dim reply = ping.Send("google.com", 2000)
+                    If reply.Status = IPStatus.Success Then
+                        Return True
+                    Else
+                        Return False
+                    End If
+                End Using
             Catch ex As Exception
                 Return False
             End Try

@@ -101,7 +101,7 @@ Public Class Export
         Dim concatFilter As String = $"{String.Join("", filePaths.Select(Function(path, index) $"[{index}:v:0]"))}concat=n={filePaths.Length}:v=1[outv]"
 
         ' Combine everything into the final FFMPEG command
-        Return $"ffmpeg -y {inputFileArgs} -filter_complex ""{concatFilter}"" -map ""[outv]"" -vn -vsync 2 {Utilities.Quote(outputFile)}"
+        Return $"ffmpeg -y {inputFileArgs} -filter_complex ""{concatFilter}"" -map ""[outv]"" -vsync 2 {Utilities.Quote(outputFile)}"
     End Function
 
 End Class

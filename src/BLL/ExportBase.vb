@@ -118,7 +118,8 @@ Public MustInherit Class ExportBase
     ''' <summary>
     ''' The full command is logged first. Then the leading "ffmpeg " is removed, so the same string
     ''' serves as log text and as process arguments. The executable is found by name, so ffmpeg must
-    ''' be reachable from the process environment. This call blocks until ffmpeg exits.
+    ''' be reachable from the process environment. This call blocks until ffmpeg exits, and a
+    ''' failed run throws, so no later step runs on its missing output.
     ''' </summary>
     Protected Sub Execute(ByVal cmd As String)
         Write2LogFile(cmd)
@@ -134,8 +135,10 @@ Public MustInherit Class ExportBase
         psi.RedirectStandardInput = True
         psi.RedirectStandardOutput = True
         psi.CreateNoWindow = True
-        Dim p As Diagnostics.Process = Diagnostics.Process.Start(psi)
-        p.WaitForExit()
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(psi)
+            p.WaitForExit()
+            If p.ExitCode <> 0 Then Throw New Exception($"ffmpeg failed with exit code {p.ExitCode}: {cmd}")
+        End Using
     End Sub
 
     Protected Sub Write2LogFile(ByVal strLogText As String)

@@ -123,7 +123,7 @@ Public Class ExportStory
         ' For example, two files give "[0:v:0][1:v:0]concat=n=2:v=1[outv]". Only video is mapped.
         Dim sFilters = String.Join("", filePaths.Select(Function(path, index) $"[{index}:v:0]")) & $"concat=n={filePaths.Length}:v=1[outv]"
 
-        Return $"ffmpeg -y {sInputs} -filter_complex ""{sFilters}"" -map ""[outv]"" -vn -vsync 2 {Utilities.Quote(outputFile)}"
+        Return $"ffmpeg -y {sInputs} -filter_complex ""{sFilters}"" -map ""[outv]"" -vsync 2 {Utilities.Quote(outputFile)}"
     End Function
 
 #End Region

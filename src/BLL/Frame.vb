@@ -410,8 +410,10 @@ Public Class Frame
         _endTime = objNav.GetAttribute("to", "")
         _videoPath = objNav.GetAttribute("videopath", "")
 
-        ' This runs before the shapes are parsed below, so it reads whatever _shapes held before
-        ' this call.
+        Dim objNav2 = objNav.SelectSingleNode("shapes")
+        _shapes.Parse(objNav2)
+
+        ' The shapes are parsed first, so unset times come from this frame's own shapes.
         If _startTime = 0 Then
             _startTime = _shapes.StartTime
         End If
@@ -419,9 +421,6 @@ Public Class Frame
         If _endTime = 0 Then
             _endTime = _shapes.EndTime
         End If
-
-        Dim objNav2 = objNav.SelectSingleNode("shapes")
-        _shapes.Parse(objNav2)
     End Sub
 
 #End Region

@@ -105,10 +105,10 @@ Public Class Scenes
     End Sub
 
     ''' <summary>
-    ''' Replaces the item at position objScene.Index, which must be inside the list.
+    ''' Replaces the scene with the same Id, wherever the sort has put it.
     ''' </summary>
     Public Sub UpdateScene(ByVal objScene As Scene)
-        Me(objScene.Index) = objScene
+        Me(Me.FindIndex(Function(s) s.Id = objScene.Id)) = objScene
         RaiseEvent SceneUpdated(objScene, objScene.Index)
     End Sub
 
@@ -331,7 +331,7 @@ Public Class Scene
         Dim lstCommand As New List(Of FFMPEGCommand)
         Dim index As Integer = 0
         For i As Integer = 0 To Me._frames.Count - 1
-            Dim objFrame As Frame = Me._frames(i)
+            Dim objFrame As Frame = lstFrames(i)
             ' Frame output takes the video's size.
             objFrame.Width = objProject.Video.FrameWidth
             objFrame.Height = objProject.Video.FrameHeight

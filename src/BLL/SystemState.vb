@@ -46,10 +46,11 @@ Public Class SystemState
     End Function
 
     ''' <summary>
-    ''' The top of the undo list is the current state.
+    ''' The top of the undo list is the current state. A new edit ends what could be redone.
     ''' </summary>
     Public Sub AddCurrentState(ByVal arrShapes As List(Of ShapeBase))
         Dim shapesUndo As List(Of ShapeBase) = CloneShapes(arrShapes)
+        _shapesRedo.Clear()
         _shapesUndo.Add(shapesUndo)
         If UndoStackSize < _stackCapacity Then
             UndoStackSize += 1
@@ -83,6 +84,7 @@ Public Class SystemState
         Dim shapesRedo As List(Of ShapeBase) = CloneShapes(_shapesRedo(_shapesRedo.Count - 1))
         _shapesUndo.Add(_shapesRedo(_shapesRedo.Count - 1))
         _shapesRedo.RemoveAt(_shapesRedo.Count - 1)
+        UndoStackSize += 1
         Return shapesRedo
     End Function
 End Class

@@ -241,7 +241,10 @@ Public Class Timeline
             End If
         End Using
 
+        ' The image of the last draw is let go once the new one shows.
+        Dim objOldImage As Image = _canvas.Image
         _canvas.Image = _bmp
+        If objOldImage IsNot Nothing Then objOldImage.Dispose()
     End Sub
 #End Region
 
@@ -295,6 +298,9 @@ Public Class Timeline
                 g.DrawPath(sPen, objGraphicsPath)
                 g.DrawImage(objIcon, objRectangle.X + 5, objRectangle.Y + 2)
                 g.DrawString(objScene.Name, font, brush, objRectangle.X + 25, objRectangle.Y + 4)
+                objIcon.Dispose()
+                grdBrush.Dispose()
+                objGraphicsPath.Dispose()
                 ' These bounds are the hit boxes used by CheckWithinScene and the mouse handlers.
                 ' Scenes not drawn here keep the bounds from an earlier paint. The element is
                 ' written back so the list holds the bounds when Scene is a value type.
@@ -447,17 +453,18 @@ Public Class Timeline
         Draw()
     End Sub
     ''' <summary>
-    ''' Only the end moves, by 10% of EndSec rather than of the visible range, so zooming is
-    ''' anchored at StartSec. The result is rounded into an Integer: 600 becomes 660, and zooming in
-    ''' from 660 gives 594, not 600. For values below 5 the step rounds away, so 4 stays 4.
+    ''' Only the end moves, by 10% of the visible range, so zooming is anchored at StartSec and
+    ''' the end stays past it. The result is rounded into an Integer: a range of 600 becomes 660,
+    ''' and zooming in from 660 gives 594, not 600. For ranges below 5 the step rounds away, so 4
+    ''' stays 4.
     ''' </summary>
     Public Sub ZoomOut()
-        _endSec = _endSec + _endSec * 0.1
+        _endSec = _endSec + (_endSec - _startSec) * 0.1
         UpdateSettings()
         Draw()
     End Sub
     Public Sub ZoomIn()
-        _endSec = _endSec - _endSec * 0.1
+        _endSec = _endSec - (_endSec - _startSec) * 0.1
         UpdateSettings()
         Draw()
     End Sub

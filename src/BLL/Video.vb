@@ -108,7 +108,9 @@ Public Class Video
 
         ' If we are on grey scale mode, convert
         If bGreyScale Then
-            originalMat = originalMat.CvtColor(ColorConversionCodes.BGR2GRAY)
+            Using colourMat As Mat = originalMat
+                originalMat = colourMat.CvtColor(ColorConversionCodes.BGR2GRAY)
+            End Using
         End If
 
         ' Return the matrix
@@ -116,17 +118,19 @@ Public Class Video
     End Function
 
     Public Function ExtractImage(ByVal intFrameNumber) As Image
-        Return Utilities.MatToBitmap(ExtractFrame(intFrameNumber))
+        Using objMat As Mat = ExtractFrame(intFrameNumber)
+            Return Utilities.MatToBitmap(objMat)
+        End Using
     End Function
 
     Public Shared Function ExtractFrameByNumber(ByVal intFrameNumber As Integer, ByVal strVideoPath As String) As Image
-        Dim originalMat As New Mat()
-        Dim vidCapture = New VideoCapture()
-        vidCapture.Open(strVideoPath)
+        Using originalMat As New Mat(), vidCapture = New VideoCapture()
+            vidCapture.Open(strVideoPath)
 
-        vidCapture.[Set](VideoCaptureProperties.PosFrames, intFrameNumber)
-        vidCapture.Read(originalMat)
-        Return Utilities.MatToBitmap(originalMat)
+            vidCapture.[Set](VideoCaptureProperties.PosFrames, intFrameNumber)
+            vidCapture.Read(originalMat)
+            Return Utilities.MatToBitmap(originalMat)
+        End Using
     End Function
 End Class
 

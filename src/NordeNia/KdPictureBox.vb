@@ -19,7 +19,9 @@ Public Class KdPictureBox
             _img = value
 
             If _img IsNot Nothing Then
+                Dim objOldImage As Image = Me.Image
                 Me.Image = CType(_img.Clone(), Image)
+                If objOldImage IsNot Nothing Then objOldImage.Dispose()
             End If
         End Set
     End Property
@@ -72,7 +74,8 @@ Public Class KdPictureBox
 
     Public Sub New(imgPath As String)
         _img = Image.FromFile(imgPath)
-        Me.Image = _img
+        ' The shown image is a copy, so drawing on it leaves the base picture as it is.
+        Me.Image = CType(_img.Clone(), Image)
     End Sub
 
     Private Function GetRelativeX(x As Integer) As Integer

@@ -428,10 +428,9 @@ Public MustInherit Class ShapeBase
     End Function
 
     Protected Function DistanceBetweenPoints(ByVal point1 As PointF, ByVal point2 As PointF) As Double
-        ' The deltas are rounded to Integer before squaring, so a delta of 0.4 on both axes yields
-        ' 0. Deltas beyond about 46340 make the Integer product exceed its range.
-        Dim deltaX As Integer = CInt(point2.X - point1.X)
-        Dim deltaY As Integer = CInt(point2.Y - point1.Y)
+        ' The deltas keep their fractions and are squared as Double.
+        Dim deltaX As Double = point2.X - point1.X
+        Dim deltaY As Double = point2.Y - point1.Y
         Return Sqrt(deltaX * deltaX + deltaY * deltaY)
     End Function
 
@@ -485,6 +484,17 @@ Public MustInherit Class ShapeBase
                         Continue For
                     Case "AnchorBoundaries"
                         ' AnchorBoundaries
+                        Continue For
+                    Case "Nodes", "Connections" ' Serializes a network's lists as the other overload does
+                        Using writer As XmlWriter = xmlShapeName.CreateNavigator().AppendChild()
+                            writer.WriteStartElement(objProperty.Name)
+                            For Each objItem As ShapeBase In objProperty.GetValue(Me)
+                                writer.WriteStartElement(If(objProperty.Name = "Nodes", "Node", "Connection"))
+                                objItem.WriteXml(writer)
+                                writer.WriteEndElement()
+                            Next
+                            writer.WriteEndElement()
+                        End Using
                         Continue For
                 End Select
 

@@ -152,6 +152,10 @@ Public Class ShapeCone
         g.FillPath(gradientBrush, lightPath)
 
         path.Dispose()
+        lightPath.Dispose()
+        fillBrush.Dispose()
+        borderPen.Dispose()
+        gradientBrush.Dispose()
 
         ' Anchors are rebuilt and drawn only while the shape is selected.
         If Me._selected Then
@@ -166,7 +170,8 @@ Public Class ShapeCone
         For Each anch In Me._anchor
             g.DrawRectangle(borderPen, anch.objRectangle)
         Next
-
+        fillBrush.Dispose()
+        borderPen.Dispose()
     End Sub
 
     Public Overrides Function WithinBoundaries(point As Point) As Boolean
@@ -384,7 +389,7 @@ Public Class ShapeCone
         shp.PtCenter = Me._ptCenter
         shp.Size = Me._size
 
-        shp.Anchor = Me._anchor
+        shp.Anchor = New List(Of Anchor)(Me._anchor)
         shp.AnchorBoundaries = Me._anchorBoundaries
 
         shp.FromSec = Me.FromSec

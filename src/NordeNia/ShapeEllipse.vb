@@ -195,6 +195,9 @@ Public Class ShapeEllipse
         g.FillRegion(fillBrush, mainRegion)
         g.DrawPath(borderPen, path)
         path.Dispose()
+        mainRegion.Dispose()
+        fillBrush.Dispose()
+        borderPen.Dispose()
 
         ' Handles are rebuilt and drawn after the fill, so they sit on top of it.
         If _selected = True Then
@@ -212,6 +215,8 @@ Public Class ShapeEllipse
         For Each objAnch As Anchor In _anchor
             g.DrawRectangle(anchorPen, objAnch.objRectangle)
         Next
+        brs.Dispose()
+        anchorPen.Dispose()
     End Sub
 
     ''' <summary>
@@ -414,7 +419,7 @@ Public Class ShapeEllipse
         objShape.PtCenter = _ptCenter
         objShape.PtLeft = _ptLeft
         objShape.PtRight = _ptRight
-        objShape.Anchor = _anchor
+        objShape.Anchor = New List(Of Anchor)(_anchor)
         objShape.AnchorBoundaries = _anchorBoundaries
         objShape.Size = _size
         objShape.FromSec = FromSec

@@ -126,6 +126,8 @@ Public Class ShapeLine
             g.FillRectangle(b, anchor.objRectangle)
             g.DrawRectangle(p, anchor.objRectangle)
         Next
+        b.Dispose()
+        p.Dispose()
     End Sub
 
     Public Overrides Function WithinBoundaries(point As Point) As Boolean
@@ -216,7 +218,9 @@ Public Class ShapeLine
 
         If g IsNot Nothing Then
             DrawAnchorPoints(g)
-            g.DrawString(minP.ToString, New Font("Calibri", 8), New SolidBrush(Color.Black), New Point(5, 5))
+            Using objFont As New Font("Calibri", 8), objBrush As New SolidBrush(Color.Black)
+                g.DrawString(minP.ToString, objFont, objBrush, New Point(5, 5))
+            End Using
         End If
     End Sub
 
@@ -300,7 +304,7 @@ Public Class ShapeLine
             .PtCenter = _ptCenter,
             .PtEnd = _ptEnd,
             .Size = _size,
-            .Anchor = _anchor,
+            .Anchor = New List(Of Anchor)(_anchor),
             .AnchorBoundaries = _anchorBoundaries,
             .FromSec = Me.FromSec,
             .ToSec = Me.ToSec,

@@ -194,6 +194,8 @@ Namespace NordeNia
                 g.FillRectangle(drawBrush, item.objRectangle)
                 g.DrawRectangle(borderPen, item.objRectangle)
             Next item
+            drawBrush.Dispose()
+            borderPen.Dispose()
         End Sub
 
         Public Overrides Function WithinBoundaries(point As Point) As Boolean
@@ -372,7 +374,8 @@ Namespace NordeNia
                     ' calculate the distance from ptEnd to current mouse pointer
                     deltax = _ptEnd.X - ptStart.X
 
-                    ' Set the control point
+                    ' Set the control point, from the dragged start
+                    _ptStart = ptStart
                     _ptControl = CalculateControlPoint()
 
 
@@ -387,7 +390,8 @@ Namespace NordeNia
                     ' calculate the distance from ptStart to current mouse pointer
                     deltax = ptEnd.X - _ptStart.X
 
-                    ' Set the control point
+                    ' Set the control point, from the dragged end
+                    _ptEnd = ptEnd
                     _ptControl = CalculateControlPoint()
 
 
@@ -424,7 +428,7 @@ Namespace NordeNia
                 .PtControl = _ptControl,
                 .PtEnd = _ptEnd,
                 .Size = Me._size,
-                .Anchor = _anchor,
+                .Anchor = New List(Of Anchor)(_anchor),
                 .AnchorBoundaries = Me._anchorBoundaries,
                 .FromSec = Me.FromSec,
                 .ToSec = Me.ToSec,

@@ -448,7 +448,7 @@ Public Class ShapeNetwork
         Dim ptMax As Point = GetMaxPoint(ptPoints.ToArray)
 
         ' Create a new rectangle based on the minimum and maximum points
-        Dim boundaries As Rectangle = New Rectangle(ptMax, CalculateSize(ptMin, ptMax))
+        Dim boundaries As Rectangle = New Rectangle(ptMin, CalculateSize(ptMin, ptMax))
 
         Return New Anchor(boundaries, AnchorPointType.None)
 
@@ -481,15 +481,23 @@ Public Class ShapeNetwork
     End Sub
 
     Public Overrides Function Clone() As Object
-        ' Nodes and Connections are assigned by reference, so the clone and the original share the
-        ' same lists and node objects. The clone keeps the id, which the shared nodes hold as ParentId.
+        ' Nodes and Connections are copied, so a change to the clone leaves the original as it is.
+        ' The clone keeps the id, which its nodes hold as ParentId, and each node keeps its id and
+        ' index.
         Dim newClone As New ShapeNetwork(_fillColor, _fillOpacity, _borderColor, _borderThickness, _borderOpacity, _borderDashStyle, _connectionThickness, _connectionColor, _connectionOpacity, _connectionStyle) With {
             .Id = _id,
-            .Nodes = _nodes,
-            .Connections = _connections,
+            .Connections = _connections.Select(Function(c) CType(c.Clone(), ShapeLine)).ToList(),
+            .NetworkClosed = _closeNetwork,
             .FromSec = FromSec,
             .ToSec = ToSec
         }
+        For Each node As ShapeEllipse In _nodes
+            Dim objNode = CType(node.Clone(), ShapeEllipse)
+            objNode.Id = node.Id
+            objNode.ParentId = _id
+            objNode.Index = node.Index
+            newClone.Nodes.Add(objNode)
+        Next
         Return newClone
     End Function
 

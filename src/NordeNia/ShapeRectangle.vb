@@ -146,6 +146,8 @@ Public Class ShapeRectangle : Inherits ShapeBase
         For Each objAnchor In _anchor
             g.DrawRectangle(pen, objAnchor.objRectangle)
         Next
+        brush.Dispose()
+        pen.Dispose()
     End Sub
     Public Overrides Function WithinBoundaries(ByVal point As Point) As Boolean
         ' This tests the padded boundary from SetAnchorPoints, so points up to 10 px outside the
@@ -234,14 +236,19 @@ Public Class ShapeRectangle : Inherits ShapeBase
     Public Overrides Sub Apply(ptStart As Point, ptEnd As Point)
         Dim pointStart As Point, pointEnd As Point
 
-        ' The points are swapped only on X, so that the start point used as top-left has the
-        ' smaller X.
+        ' The points are swapped on X, and then their Y values on Y, so that the start point used
+        ' as top-left has the smaller X and the smaller Y.
         If ptStart.X > ptEnd.X Then
             pointStart = ptEnd
             pointEnd = ptStart
         Else
             pointStart = ptStart
             pointEnd = ptEnd
+        End If
+        If pointStart.Y > pointEnd.Y Then
+            Dim intY As Integer = pointStart.Y
+            pointStart.Y = pointEnd.Y
+            pointEnd.Y = intY
         End If
 
         _ptTopLeft = pointStart
@@ -258,14 +265,14 @@ Public Class ShapeRectangle : Inherits ShapeBase
     End Sub
 
     Public Overrides Function ContainsPoint(point As Point) As Boolean
-        'Detect collision with point through formula: x2/a2 + y2/b2 = 1. 
+        'Detect collision with point: within half the width and half the height of the centre.
         Dim radiusX = Me._size.Width / 2
         Dim radiusY = Me._size.Height / 2
 
         Dim x As Double = point.X - Me._ptCenter.X
         Dim y As Double = point.Y - Me._ptCenter.Y
 
-        Return ((x * x / (radiusX * radiusX)) + (y * y / (radiusY * radiusY))) <= 1
+        Return Math.Abs(x) <= radiusX AndAlso Math.Abs(y) <= radiusY
     End Function
 
     Public Overrides Sub MoveTo(newLocation As Point)
@@ -373,7 +380,7 @@ Public Class ShapeRectangle : Inherits ShapeBase
             .PtBottomLeft = Me._ptBottomLeft,
             .PtBottomRight = Me._ptBottomRight,
             .PtCenter = Me._ptCenter,
-            .Anchor = Me._anchor,
+            .Anchor = New List(Of Anchor)(Me._anchor),
             .AnchorBoundaries = Me._anchorBoundaries,
             .Size = Me._size,
             .FromSec = Me.FromSec,

@@ -237,12 +237,15 @@ Public Class ShapeText
 
         'initialize
         fillBrush = New SolidBrush(Color.FromArgb(_fillOpacity, _fillColor))
-        ' Opacities are used as alpha. Color.FromArgb throws for values outside 0–255.
+        ' Opacities are used as alpha. Color.FromArgb throws for values outside 0–255. The brush
+        ' and font of the last draw are let go before they are made again.
+        _brushText?.Dispose()
         _brushText = New SolidBrush(Color.FromArgb(_fontOpacity, _fontColor))
         borderPen = New Pen(Color.FromArgb(_borderOpacity, _borderColor), _borderThickness)
         borderPen.DashStyle = _borderDashStyle
 
         ' The font is rebuilt on each draw so that property changes and parsed values take effect.
+        _font?.Dispose()
         _font = New Font(_fontFamily, _fontSize, _fontStyle)
 
         sizeText = g.MeasureString(_stringText, _font)
@@ -254,10 +257,9 @@ Public Class ShapeText
         rPoint = New Point(Math.Min(_ptLeft.X, _ptRight.X), Math.Min(_ptTop.Y, _ptBottom.Y))
         rect = New Rectangle(rPoint, New Size(Math.Abs(_ptLeft.X - _ptRight.X), Math.Abs(_ptTop.Y - _ptBottom.Y)))
         textPath = New GraphicsPath
-        ' The rectangle is added to the path only when there is a border. With thickness 0 the
-        ' path is empty, so FillPath below paints nothing.
+        ' The rectangle is always filled below; the border is drawn only when it has a thickness.
+        textPath.AddRectangle(rect)
         If _borderThickness > 0 Then
-            textPath.AddRectangle(rect)
             g.DrawPath(borderPen, textPath)
         End If
 
@@ -267,6 +269,8 @@ Public Class ShapeText
         g.DrawString(_stringText, _font, _brushText, textStartPoint)
 
         textPath.Dispose()
+        fillBrush.Dispose()
+        borderPen.Dispose()
 
         If _selected Then
             SetAnchorPoints(g)
@@ -293,10 +297,10 @@ Public Class ShapeText
                 textStartPoint.Y = _ptTop.Y
             Case TextAlign.TOP_CENTER
                 textStartPoint.X = _ptCenter.X - (sTextSize.Width / 2)
-                textStartPoint.Y = _ptTop.Y - (sTextSize.Height / 2)
+                textStartPoint.Y = _ptTop.Y
             Case TextAlign.TOP_RIGHT
                 textStartPoint.X = _ptRight.X - sTextSize.Width
-                textStartPoint.Y = _ptTop.Y + (sTextSize.Height / 2)
+                textStartPoint.Y = _ptTop.Y
             Case TextAlign.MIDDLE_LEFT
                 textStartPoint.X = _ptLeft.X
                 textStartPoint.Y = _ptCenter.Y - (sTextSize.Height / 2)
@@ -332,6 +336,8 @@ Public Class ShapeText
         For Each anchorRectangle As Anchor In _anchor
             g.DrawRectangle(anchorPen, anchorRectangle.objRectangle)
         Next
+        anchorBrush.Dispose()
+        anchorPen.Dispose()
 
 
     End Sub
@@ -613,7 +619,7 @@ Public Class ShapeText
         t.PtCenter = _ptCenter
         t.PtLeft = _ptLeft
         t.PtRight = _ptRight
-        t.Anchor = _anchor
+        t.Anchor = New List(Of Anchor)(_anchor)
         t.AnchorBoundaries = _anchorBoundaries
         t.Size = _size
         t.FromSec = FromSec

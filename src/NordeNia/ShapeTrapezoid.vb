@@ -95,6 +95,7 @@ Public Class ShapeTrapezoid
 
 			Dim clrBorder As Color = Color.FromArgb(_borderOpacity, _borderColor)
 			Using pen As New Pen(clrBorder, _borderThickness)
+				pen.DashStyle = _borderDashStyle
 				g.DrawPath(pen, path)
 			End Using
 		End Using
@@ -111,6 +112,8 @@ Public Class ShapeTrapezoid
 		For Each objAnchorPoint As Anchor In _anchor
 			g.DrawRectangle(pen, objAnchorPoint.objRectangle)
 		Next
+		brush.Dispose()
+		pen.Dispose()
 	End Sub
 
 	Public Overrides Function WithinBoundaries(point As Point) As Boolean
@@ -295,7 +298,7 @@ Public Class ShapeTrapezoid
 			.PtBottomLeft = _ptBottomLeft,
 			.PtBottomRight = _ptBottomRight,
 			.PtCenter = _ptCenter,
-			.Anchor = _anchor,
+			.Anchor = New List(Of Anchor)(_anchor),
 			.AnchorBoundaries = _anchorBoundaries,
 			.Size = _size,
 			.FromSec = FromSec,
@@ -383,6 +386,8 @@ Public Class ShapeTrapezoid
 		_ptBottomRight = ptEnd
 		_ptTopRight = New Point(_ptBottomRight.X, _ptTopLeft.Y)
 		_ptBottomLeft = New Point(_ptTopLeft.X, _ptBottomRight.Y)
+		' The size is kept, so that a move by the centre rebuilds the corners around it.
+		_size = CalculateSize()
 		Console.WriteLine(_ptTopLeft)
 		Console.WriteLine(_size)
 		CalculateCenterPoint()
