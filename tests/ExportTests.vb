@@ -19,6 +19,16 @@ Public Class ExportTests
 
         Assert.Equal(output, completed)
         Assert.InRange(AppFixture.Duration(output), 21.0, 23.0)
+
+        ' An ffmpeg run that fails, here on a folder that is not there, stops the export, which
+        ' says so and does not complete.
+        objExport = New Export(ProjectTests.MakeProject("exportfails"))
+        completed = Nothing
+        AddHandler objExport.Completed, Sub(file) completed = file
+        Dim said = AnswerMessage(DialogResult.OK)
+        objExport.Generate(Path.Combine(AppFixture.Folder, "missing", "failed.mp4"))
+        Assert.Contains("ffmpeg failed", said())
+        Assert.Null(completed)
     End Sub
 
     ''' <summary>

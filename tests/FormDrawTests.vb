@@ -128,6 +128,7 @@ Public Class FormDrawTests
             Mouse(form, "Up", point.X, point.Y)
             AnswerDialog(Of Form)(Sub(dlg)
                                       CallByName(dlg, If(TypeOf dlg Is FormNetworkProperties, "NodeBorderThickness", "BorderThickness"), CallType.Let, 7)
+                                      dlg.Controls.Find("TxtStartTime", True)(0).Text = "99999999999"
                                       dlg.Controls.Find("TxtStartTime", True)(0).Text = "2"
                                       dlg.Controls.Find("TxtEndTime", True)(0).Text = "4"
                                       CType(dlg.Controls.Find("BtnSave", True)(0), Button).PerformClick()
@@ -197,7 +198,32 @@ Public Class FormDrawTests
         Drag(form, 200, 155, 200, 255)
         Assert.Equal({"ShapeRectangle", "ShapeEllipse"}, objShapes.Select(Function(s) s.GetType().Name))
         Assert.Equal(New Point(200, 255), objShapes(1).PtCenter)
+
+        ' A new edit after an undo leaves nothing to redo.
+        Click(form, "BtnUndo")
+        Draw(form, "BtnCone", 280, 20, 380, 90)
+        Click(form, "BtnRedo")
+        Assert.Equal({"ShapeRectangle", "ShapeEllipse", "ShapeCone"}, objShapes.Select(Function(s) s.GetType().Name))
+        Assert.Equal(New Point(200, 155), objShapes(1).PtCenter)
         form.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub UndoKeepsAtMostAHundredStatesThroughRedo()
+        Dim objState As New SystemState()
+        For i As Integer = 1 To 101
+            objState.AddCurrentState(New List(Of ShapeBase))
+        Next
+        For i As Integer = 1 To 5
+            objState.Undo()
+            objState.Redo()
+        Next
+        objState.AddCurrentState(New List(Of ShapeBase))
+        Dim undone As Integer = 0
+        Do While objState.Undo() IsNot Nothing
+            undone += 1
+        Loop
+        Assert.Equal(99, undone)
     End Sub
 
     <Fact>
@@ -219,6 +245,8 @@ Public Class FormDrawTests
 
         Click(form, "BtnUndo")
         objNetwork = CType(form.Frame.Shapes.Single(), ShapeNetwork)
+        Assert.Equal(width, objNetwork.Nodes(1).ShapeBoundary.Width)
+        Assert.Equal(New Point(155, 355), objNetwork.Nodes(1).PtCenter)
         Mouse(form, "Down", 255, 295)
         Click(form, "BtnDelete")
         Assert.Equal(2, objNetwork.Nodes.Count)
@@ -268,7 +296,85 @@ Public Class FormDrawTests
         Assert.Equal({2, 9, 40}, {objClone.FromSec, objClone.ToSec, objClone.BorderOpacity})
 
         Dim objNetwork As New ShapeNetwork(Color.White, 255, Color.Black, 1, 255, Drawing2D.DashStyle.Solid, 1, Color.Black, 255, Drawing2D.DashStyle.Solid)
-        objNetwork.AddNode(New ShapeEllipse(Color.White, 255, Color.Black, 1, 255, Drawing2D.DashStyle.Solid), New Point(0, 0), New Point(20, 20))
-        Assert.Equal(objNetwork.Nodes(0).ParentId, CType(objNetwork.Clone(), ShapeNetwork).Id)
+        For Each x As Integer In {0, 100, 200}
+            objNetwork.AddNode(New ShapeEllipse(Color.White, 255, Color.Black, 1, 255, Drawing2D.DashStyle.Solid), New Point(x, 0), New Point(x + 20, 20))
+        Next
+        objNetwork.CloseNetwork()
+        Dim objNetworkClone = CType(objNetwork.Clone(), ShapeNetwork)
+        Assert.Equal(objNetwork.Nodes(0).ParentId, objNetworkClone.Id)
+
+        ' A clone has nodes, connections and handles of its own: changing it leaves the original
+        ' as it was, and a closed network stays closed.
+        objNetworkClone.UpdateNodeLocation(objNetworkClone.Nodes(1), New Point(110, 200))
+        Assert.Equal(New Point(110, 10), objNetwork.Nodes(1).PtCenter)
+        Assert.Equal(3, objNetworkClone.Connections.Count)
+        For Each objShape As ShapeBase In {New ShapeRectangle(), New ShapeCone(), New ShapeTrapezoid(), New ShapeLineCurve()}
+            objShape.Apply(New Point(10, 10), New Point(110, 60))
+            Dim objHandles = objShape.Anchor.ToArray()
+            CType(objShape.Clone(), ShapeBase).Apply(New Point(200, 200), New Point(300, 260))
+            Assert.Equal(objHandles, objShape.Anchor)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Where shapes are hit, drawn and written: a rectangle dragged upward, its corners, a trapezoid
+    ''' moved by its centre and its dashed border, a text box with no border and top alignment, and
+    ''' a network's handle area and its XML.
+    ''' </summary>
+    <Fact>
+    Public Sub ShapesHitDrawAndWriteWhereTheyAre()
+        Dim objRectangle As New ShapeRectangle(Color.White, 255, Color.Black, 1, 255, Drawing2D.DashStyle.Solid)
+        objRectangle.Apply(New Point(100, 200), New Point(300, 80))
+        Assert.Equal({New Point(100, 80), New Point(200, 120)}, {objRectangle.PtTopLeft, CType(objRectangle.Size, Point)})
+        Assert.True(objRectangle.ContainsPoint(New Point(295, 85)))
+
+        Dim objTrapezoid As New ShapeTrapezoid(Color.White, 0, Color.Black, 1, 255, Drawing2D.DashStyle.Dash)
+        objTrapezoid.Apply(New Point(10, 10), New Point(190, 90))
+        objTrapezoid.CalculateAnchorPointFromNewCenterPoint(New Point(100, 50))
+        Assert.Equal(New Point(10, 10), objTrapezoid.PtTopLeft)
+        Using bmp As New Bitmap(200, 100), g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            objTrapezoid.Draw(g)
+            Assert.Contains(Enumerable.Range(20, 160), Function(x) bmp.GetPixel(x, 10).ToArgb() = Color.White.ToArgb())
+        End Using
+
+        Dim objText As New ShapeText("Goal", Color.Red, Color.Black, 0, 255, "DejaVu Sans", Color.Black, 12, FontStyle.Regular, 255, TextAlign.TOP_CENTER, Drawing2D.DashStyle.Solid)
+        objText.Apply(New Point(10, 10), New Point(190, 90))
+        Using bmp As New Bitmap(200, 100), g As Graphics = Graphics.FromImage(bmp)
+            objText.Draw(g)
+            Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(15, 85).ToArgb())
+        End Using
+        Dim textStart = GetType(ShapeText).GetMethod("GetTextStartPoint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each align In {TextAlign.TOP_LEFT, TextAlign.TOP_CENTER, TextAlign.TOP_RIGHT}
+            objText.TextAlign = align
+            Assert.Equal(10, CType(textStart.Invoke(objText, {New SizeF(40, 20)}), Point).Y)
+        Next
+
+        Dim objNetwork As New ShapeNetwork(Color.White, 255, Color.Black, 1, 255, Drawing2D.DashStyle.Solid, 1, Color.Black, 255, Drawing2D.DashStyle.Solid)
+        objNetwork.AddNode(New ShapeEllipse(), New Point(0, 0), New Point(20, 20))
+        objNetwork.AddNode(New ShapeEllipse(), New Point(100, 50), New Point(120, 70))
+        Assert.Equal(objNetwork.ShapeBoundary.Location, objNetwork.GetActiveAnchorPoint(New Point(5, 5)).objRectangle.Location)
+        Dim objParsed As New ShapeNetwork()
+        objParsed.Parse(objNetwork.WriteXml(New Xml.XmlDocument()).CreateNavigator())
+        Assert.Equal(New Point(110, 60), objParsed.Nodes(1).PtCenter)
+    End Sub
+
+    <Fact>
+    Public Sub PictureFromAFileKeepsItsBaseImageThroughRedraws()
+        Dim file As String = Path.Combine(AppFixture.Folder, "base.png")
+        Using bmp As New Bitmap(100, 60)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.Green)
+            End Using
+            bmp.Save(file)
+        End Using
+        Using pic As New KdPictureBox(file)
+            Dim objRectangle As New ShapeRectangle(Color.Red, 255, Color.Red, 1, 255, Drawing2D.DashStyle.Solid)
+            objRectangle.Apply(New Point(10, 10), New Point(50, 50))
+            pic.ReDraw(New List(Of ShapeBase) From {objRectangle})
+            Assert.Equal(Color.Red.ToArgb(), CType(pic.Image, Bitmap).GetPixel(30, 30).ToArgb())
+            pic.ReDraw(New List(Of ShapeBase))
+            Assert.Equal(Color.Green.ToArgb(), CType(pic.Image, Bitmap).GetPixel(30, 30).ToArgb())
+        End Using
     End Sub
 End Class

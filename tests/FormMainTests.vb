@@ -34,6 +34,15 @@ Public Class FormMainTests
         Dim form = OpenMain(ProjectTests.MakeProject("playback"))
         Dim player = CType(Member(form, "_vlcPlayer"), Vlc.DotNet.Forms.VlcControl).VlcMediaPlayer
         Assert.True(WaitFor(Function() player.IsPlaying))
+        ' The player's ticks reach the time label through the form's own thread.
+        Dim label = CType(Member(form, "LblVideoCurrent"), Label)
+        Dim shown As String = label.Text
+        Control.CheckForIllegalCrossThreadCalls = True
+        Try
+            Assert.True(WaitFor(Function() label.Text <> shown))
+        Finally
+            Control.CheckForIllegalCrossThreadCalls = False
+        End Try
 
         Click(form, "BtnPlayPause")
         Assert.True(WaitFor(Function() Not player.IsPlaying))
@@ -95,6 +104,12 @@ Public Class FormMainTests
         CType(Member(form, "HScrollTimeline"), HScrollBar).Value = 4
         Application.DoEvents()
         Assert.Equal({4, 24}, {objTimeline.StartSec, objTimeline.EndSec})
+        Dim drawn As Image = objTimeline.Canvas.Image
+        For i As Integer = 1 To 20
+            Raise(CType(Member(form, "BtnZoomIn"), Control), "OnClick")
+        Next
+        Assert.InRange(objTimeline.EndSec, 5, 9)
+        Assert.Throws(Of ArgumentException)(Function() drawn.Width)
         CloseMain(form)
     End Sub
 
@@ -125,8 +140,8 @@ Public Class FormMainTests
 
         objUser.ScenesAllowed = 4
         AnswerDialog(Of FormAddScene)(Sub(dlg)
-                                          dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:05"
-                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:09"
+                                          dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:09"
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:19"
                                           said = AnswerMessage(DialogResult.OK)
                                           AnswerDialog(Of FormAddScene)(Sub(again) again.DialogResult = DialogResult.Cancel)
                                           CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
@@ -169,38 +184,59 @@ Public Class FormMainTests
     End Sub
 
     ''' <summary>
-    ''' A right click picks the scene; editing keeps its frames inside it, and deleting takes the
-    ''' scene and its frame tiles away.
+    ''' A right click picks the scene; editing keeps its frames inside it and clear of the other
+    ''' scene, and deleting takes the scene and its frame tiles away. A right click off every scene
+    ''' offers no scene to delete; the scene left keeps its frame tiles working.
     ''' </summary>
     <Fact>
     Public Sub EditSceneAndDeleteScene()
         AppFixture.SignInTestUser()
         Dim objProject = ProjectTests.MakeProject("editscene")
         Dim form = OpenMain(objProject)
-        TimelineClick(form, 15, MouseButtons.Right)
+        TimelineClick(form, 5, MouseButtons.Right)
 
         Dim said As Func(Of String) = Nothing
         AnswerDialog(Of FormAddScene)(Sub(dlg)
-                                          dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:13"
+                                          dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:03"
                                           said = AnswerMessage(DialogResult.OK)
                                           CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
                                       End Sub)
         MenuClick(form, "EditSceneToolStripMenuItem")
         Assert.Contains("outside the scene's time range", said())
-        Assert.Equal(10.0F, objProject.Scenes(1).FromSec)
+        Assert.Equal(0.0F, objProject.Scenes(0).FromSec)
 
         AnswerDialog(Of FormAddScene)(Sub(dlg)
-                                          dlg.Controls.Find("TxtSceneName", True)(0).Text = "Second half"
-                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:19"
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:12"
+                                          said = AnswerMessage(DialogResult.OK)
+                                          AnswerDialog(Of FormAddScene)(Sub(again) again.DialogResult = DialogResult.Cancel)
                                           CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
                                       End Sub)
         MenuClick(form, "EditSceneToolStripMenuItem")
-        Assert.Equal({"Second half", "19"}, {objProject.Scenes(1).Name, CStr(objProject.Scenes(1).ToSec)})
+        Assert.StartsWith("Scene collides", said())
+        Assert.Equal(8.0F, objProject.Scenes(0).ToSec)
 
+        AnswerDialog(Of FormAddScene)(Sub(dlg)
+                                          dlg.Controls.Find("TxtSceneName", True)(0).Text = "First half"
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:09"
+                                          CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()
+                                      End Sub)
+        MenuClick(form, "EditSceneToolStripMenuItem")
+        Assert.Equal({"First half", "9"}, {objProject.Scenes(0).Name, CStr(objProject.Scenes(0).ToSec)})
+
+        Dim deleteScene = CType(Member(form, "DeleteSceneMnuTimeline"), ToolStripMenuItem)
+        TimelineClick(form, 9.5, MouseButtons.Right)
+        Assert.False(deleteScene.Available)
+        TimelineClick(form, 5, MouseButtons.Right)
+        Assert.True(deleteScene.Available)
         AnswerMessage(DialogResult.Yes)
         MenuClick(form, "DeleteSceneMnuTimeline")
-        Assert.Equal({"Scene 0"}, objProject.Scenes.Select(Function(s) s.Name))
-        Assert.Equal({50.0F}, Tiles(form).Select(Function(t) CType(t.Tag, Frame).FrameNumber))
+        Assert.Equal({"Scene 10"}, objProject.Scenes.Select(Function(s) s.Name))
+        Assert.Equal({300.0F}, Tiles(form).Select(Function(t) CType(t.Tag, Frame).FrameNumber))
+
+        Mouse(Tiles(form).Single(), "Enter", 5, 5)
+        MenuClick(form, "DeleteFrameToolStripMenuItem")
+        Assert.Empty(objProject.Scenes(0).Frames)
+        Assert.Empty(Tiles(form))
         CloseMain(form)
     End Sub
 
@@ -236,6 +272,17 @@ Public Class FormMainTests
         Mouse(tile, "Enter", 5, 5)
         MenuClick(form, "DeleteFrameToolStripMenuItem")
         Assert.Equal({50.0F}, objScene.Frames.Select(Function(f) f.FrameNumber))
+        Assert.Equal(2, Tiles(form).Count)
+
+        ' A frame stepped to past the scene's end lies in no scene, and is refused.
+        Dim trackBar = CType(Member(form, "TrkVideo"), TrackBar)
+        trackBar.Value = 9
+        Raise(trackBar, "OnScroll")
+        Click(form, "BtnNextFrame")
+        AnswerDialog(Of FormDraw)(Sub(dlg) Click(dlg, "BtnOk"))
+        Dim said = AnswerMessage(DialogResult.OK)
+        Click(form, "BtnAddFrame")
+        Assert.StartsWith("The frame is outside every scene", said())
         Assert.Equal(2, Tiles(form).Count)
         CloseMain(form)
     End Sub
@@ -287,11 +334,13 @@ Public Class FormMainTests
     End Sub
 
     ''' <summary>
-    ''' What FormOptions saves is the style FormDraw gives a new shape.
+    ''' What FormOptions saves is the style FormDraw gives a new shape; a saved font size that the
+    ''' list does not hold stays as it is.
     ''' </summary>
     <Fact>
     Public Sub OptionsSetTheStyleOfNewShapes()
         AppFixture.SignInTestUser()
+        AppFixture.Settings("U_TEXT_FONT_SIZE") = 13
         Dim form = OpenMain(ProjectTests.MakeProject("options"))
         AnswerDialog(Of FormOptions)(Sub(dlg)
                                          CType(dlg.Controls.Find("TrkFillOpacity", True)(0), TrackBar).Value = 77
@@ -300,6 +349,7 @@ Public Class FormMainTests
                                      End Sub)
         MenuClick(form, "OptionsMnuMain")
         CloseMain(form)
+        Assert.Equal(13, AppFixture.Settings("U_TEXT_FONT_SIZE"))
 
         Dim draw As New FormDraw(ProjectTests.MakeProject("options").Video, 150)
         draw.Show()

@@ -48,4 +48,17 @@ Public Class ProjectTests
         Assert.Equal(New Point(400, 300), CType(objShapes(1), ShapeLine).PtEnd)
         Assert.Equal(1, objShapes(1).FromSec)
     End Sub
+
+    ''' <summary>
+    ''' Each frame's still is read from the video, which is let go at once.
+    ''' </summary>
+    <Fact>
+    Public Sub FrameStillsLetTheVideoGo()
+        Dim openVideo = Function() AppFixture.Run("ls", $"-l /proc/{Process.GetCurrentProcess().Id}/fd").Split(ControlChars.Lf).Count(Function(l) l.EndsWith(AppFixture.VideoPath))
+        Dim before As Integer = openVideo()
+        For i As Integer = 1 To 3
+            Assert.NotNull(New Frame(25 * i, AppFixture.VideoPath, 640, 360).BgImage)
+        Next
+        Assert.Equal(before, openVideo())
+    End Sub
 End Class

@@ -45,7 +45,8 @@ Public Class ServiceTests
     End Sub
 
     ''' <summary>
-    ''' Without internet the window says so; a sign-in reaches the stand-in and its refusal is shown.
+    ''' Without internet the window says so, and its check goes on through the form's own thread;
+    ''' a sign-in reaches the stand-in and its refusal is shown. The password is not kept on disk.
     ''' </summary>
     <Fact>
     Public Sub SignInWindowShowsTheServiceRefusal()
@@ -53,13 +54,23 @@ Public Class ServiceTests
         Using form As New FormLogin()
             form.Show()
             Application.DoEvents()
-            Assert.Equal("Please connect to the internet", form.Controls.Find("LblErrorMessage", True)(0).Text)
+            Dim message = form.Controls.Find("LblErrorMessage", True)(0)
+            Assert.Equal("Please connect to the internet", message.Text)
+            Control.CheckForIllegalCrossThreadCalls = True
+            Try
+                Assert.True(WaitFor(Function() message.Text = "Check your internet connection"))
+            Finally
+                Control.CheckForIllegalCrossThreadCalls = False
+            End Try
             form.Controls.Find("TxtUsername", True)(0).Text = "bob"
+            form.Controls.Find("TxtPassword", True)(0).Text = "secret"
             Dim said = AnswerMessage(DialogResult.OK)
             Raise(form.Controls.Find("BtnLogin", True)(0), "OnClick")
             Assert.StartsWith("Sign-in refused for bob on device", said())
             Assert.Equal(DialogResult.None, form.DialogResult)
             form.Close()
         End Using
+        Assert.Equal("", AppFixture.Settings("PASSWORD"))
+        Assert.Equal("bob", AppFixture.Settings("USERNAME"))
     End Sub
 End Class

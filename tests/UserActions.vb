@@ -44,12 +44,13 @@ Public Module UserActions
     End Sub
 
     ''' <summary>
-    ''' Answers the next modal dialog of type T once it is open, as a user would.
+    ''' Answers the next modal dialog of type T once it is open, as a user would; with a kind, only
+    ''' a dialog of that type name.
     ''' </summary>
-    Public Sub AnswerDialog(Of T As Form)(ByVal answer As Action(Of T))
+    Public Sub AnswerDialog(Of T As Form)(ByVal answer As Action(Of T), Optional ByVal kind As String = Nothing)
         Dim handler As EventHandler = Nothing
         handler = Sub(sender, e)
-                      Dim dlg = Application.OpenForms.OfType(Of T)().LastOrDefault()
+                      Dim dlg = Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) kind Is Nothing OrElse f.GetType().Name = kind)
                       If dlg Is Nothing OrElse Not dlg.Visible OrElse Not dlg.Modal Then Exit Sub
                       RemoveHandler Application.Idle, handler
                       answer(dlg)
@@ -65,7 +66,7 @@ Public Module UserActions
         AnswerDialog(Of Form)(Sub(dlg)
                                   text = CStr(Member(dlg, "msgbox_text"))
                                   dlg.DialogResult = result
-                              End Sub)
+                              End Sub, "MessageBoxForm")
         Return Function() text
     End Function
 
