@@ -55,6 +55,8 @@ Public Class ProjectTests
     <Fact>
     Public Sub FrameStillsLetTheVideoGo()
         Dim openVideo = Function() AppFixture.Run("ls", $"-l /proc/{Process.GetCurrentProcess().Id}/fd").Split(ControlChars.Lf).Count(Function(l) l.EndsWith(AppFixture.VideoPath))
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         Dim before As Integer = openVideo()
         For i As Integer = 1 To 3
             Assert.NotNull(New Frame(25 * i, AppFixture.VideoPath, 640, 360).BgImage)
