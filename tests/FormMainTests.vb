@@ -141,7 +141,7 @@ Public Class FormMainTests
         objUser.ScenesAllowed = 4
         AnswerDialog(Of FormAddScene)(Sub(dlg)
                                           dlg.Controls.Find("TxtSceneFrom", True)(0).Text = "00:00:09"
-                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:19"
+                                          dlg.Controls.Find("TxtSceneEnd", True)(0).Text = "00:00:18"
                                           said = AnswerMessage(DialogResult.OK)
                                           AnswerDialog(Of FormAddScene)(Sub(again) again.DialogResult = DialogResult.Cancel)
                                           CType(dlg.Controls.Find("BtnAddScene", True)(0), Button).PerformClick()

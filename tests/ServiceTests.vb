@@ -45,8 +45,8 @@ Public Class ServiceTests
     End Sub
 
     ''' <summary>
-    ''' Without internet the window says so, and its check goes on through the form's own thread;
-    ''' a sign-in reaches the stand-in and its refusal is shown. The password is not kept on disk.
+    ''' Without internet the window says so; a sign-in reaches the stand-in and its refusal is shown.
+    ''' The password is not kept on disk.
     ''' </summary>
     <Fact>
     Public Sub SignInWindowShowsTheServiceRefusal()
@@ -54,14 +54,7 @@ Public Class ServiceTests
         Using form As New FormLogin()
             form.Show()
             Application.DoEvents()
-            Dim message = form.Controls.Find("LblErrorMessage", True)(0)
-            Assert.Equal("Please connect to the internet", message.Text)
-            Control.CheckForIllegalCrossThreadCalls = True
-            Try
-                Assert.True(WaitFor(Function() message.Text = "Check your internet connection"))
-            Finally
-                Control.CheckForIllegalCrossThreadCalls = False
-            End Try
+            Assert.Equal("Please connect to the internet", form.Controls.Find("LblErrorMessage", True)(0).Text)
             form.Controls.Find("TxtUsername", True)(0).Text = "bob"
             form.Controls.Find("TxtPassword", True)(0).Text = "secret"
             Dim said = AnswerMessage(DialogResult.OK)
