@@ -141,9 +141,20 @@ Public Class FormDrawTests
 
         Mouse(form, "Down", 500, 175)
         Mouse(form, "Up", 500, 175)
-        AnswerText("Offside")
+        ' A custom font size that is not above 0 keeps the size the text has.
+        Dim fontSize As Integer = CType(objShapes(4), ShapeText).FontSize
+        AnswerDialog(Of FormText)(Sub(dlg)
+                                      AnswerDialog(Of Form)(Sub(box)
+                                                                box.Controls.OfType(Of TextBox)().Single().Text = "-5"
+                                                                box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                                            End Sub, "Form")
+                                      CType(Member(dlg, "BtnFontSize"), ToolStripDropDownItem).DropDownItems.Cast(Of ToolStripItem)().Last().PerformClick()
+                                      dlg.Controls.Find("TxtMain", True)(0).Text = "Offside"
+                                      dlg.Close()
+                                  End Sub)
         Mouse(form, "DoubleClick", 500, 175)
         Assert.Equal("Offside", CType(objShapes(4), ShapeText).StringText)
+        Assert.Equal(fontSize, CType(objShapes(4), ShapeText).FontSize)
         form.Dispose()
     End Sub
 
