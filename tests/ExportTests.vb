@@ -20,6 +20,15 @@ Public Class ExportTests
         Assert.Equal(output, completed)
         Assert.InRange(AppFixture.Duration(output), 21.0, 23.0)
 
+        ' A scene added after another was removed has clips of its own: a 4 s scene before the
+        ' 11 s of the other.
+        AppFixture.SignInTestUser(Userlevel.PAID)
+        Dim objProject = ProjectTests.MakeProject("exportreplaced")
+        objProject.Scenes.RemoveScene(objProject.Scenes(0))
+        objProject.Scenes.AddScene(New Scene("Late", 0, 4))
+        Call New Export(objProject).Generate(output)
+        Assert.InRange(AppFixture.Duration(output), 14.5, 15.5)
+
         ' An ffmpeg run that fails, here on a folder that is not there, stops the export, which
         ' says so and does not complete.
         objExport = New Export(ProjectTests.MakeProject("exportfails"))

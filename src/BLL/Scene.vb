@@ -29,11 +29,12 @@ Public Class Scenes
     End Sub
 
     ''' <summary>
-    ''' Index is the count before insertion, then the list is re-sorted by FromSec, so Index records
-    ''' insertion order rather than sorted position.
+    ''' Index is one past the highest index held, so it stays unique after a removal and the
+    ''' scenes' clip files do not overwrite each other. The list is then re-sorted by FromSec, so
+    ''' Index records insertion order rather than sorted position.
     ''' </summary>
     Public Shadows Sub AddScene(ByVal objScene As Scene)
-        objScene.Index = Me.Count
+        objScene.Index = If(Me.Count = 0, 0, Me.Max(Function(s) s.Index) + 1)
         MyBase.Add(objScene)
         Me.Refresh()
         RaiseEvent SceneAdded(objScene, objScene.Index)
