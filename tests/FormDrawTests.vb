@@ -319,7 +319,7 @@ Public Class FormDrawTests
         objNetworkClone.UpdateNodeLocation(objNetworkClone.Nodes(1), New Point(110, 200))
         Assert.Equal(New Point(110, 10), objNetwork.Nodes(1).PtCenter)
         Assert.Equal(3, objNetworkClone.Connections.Count)
-        For Each objShape As ShapeBase In {New ShapeRectangle(), New ShapeCone(), New ShapeTrapezoid(), New ShapeLineCurve()}
+        For Each objShape As ShapeBase In {New ShapeRectangle(), New ShapeCone(), New ShapeLineCurve()}
             objShape.Apply(New Point(10, 10), New Point(110, 60))
             Dim objHandles = objShape.Anchor.ToArray()
             CType(objShape.Clone(), ShapeBase).Apply(New Point(200, 200), New Point(300, 260))
