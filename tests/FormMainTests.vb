@@ -270,6 +270,11 @@ Public Class FormMainTests
         Assert.Equal(objScene.Frames(1).Id, CType(tile.Tag, Frame).Id)
 
         Mouse(tile, "Enter", 5, 5)
+        ' A hovered tile narrower than 17 pixels still paints its text.
+        tile.Width = 16
+        Using bmp As New Bitmap(16, tile.Height), g = Graphics.FromImage(bmp)
+            Raise(tile, "OnPaint", New PaintEventArgs(g, tile.ClientRectangle))
+        End Using
         MenuClick(form, "DeleteFrameToolStripMenuItem")
         Assert.Equal({50.0F}, objScene.Frames.Select(Function(f) f.FrameNumber))
         Assert.Equal(2, Tiles(form).Count)
