@@ -81,10 +81,7 @@ Public Class KdPictureBox
     Private Function GetRelativeX(x As Integer) As Integer
         If Me.Image Is Nothing Then Return x
 
-        Dim imageAspect As Single = CSng(Me.Image.Width) / CSng(Me.Image.Height)
-        Dim controlAspect As Single = CSng(Me.Width) / CSng(Me.Height)
         Dim ratioWidth As Single = CSng(Me.Image.Width / Me.Width)
-        Dim ratioHeight As Single = CSng(Me.Image.Height / Me.Height)
 
         Return CInt(x * ratioWidth)
     End Function
@@ -92,9 +89,6 @@ Public Class KdPictureBox
     Private Function GetRelativeY(y As Integer) As Integer
         If Me.Image Is Nothing Then Return y
 
-        Dim imageAspect As Single = CSng(Me.Image.Width) / CSng(Me.Image.Height)
-        Dim controlAspect As Single = CSng(Me.Width) / CSng(Me.Height)
-        Dim ratioWidth As Single = CSng(Me.Image.Width / Me.Width)
         Dim ratioHeight As Single = CSng(Me.Image.Height / Me.Height)
 
         Return CInt(y * ratioHeight)

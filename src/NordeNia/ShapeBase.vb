@@ -389,8 +389,6 @@ Public MustInherit Class ShapeBase
         Dim lst As New List(Of PointF)
         Dim centerX As Single = rect.X + (rect.Width / 2)
         Dim centerY As Single = rect.Y + (rect.Height / 2)
-        Dim a As Single = rect.Width / 2
-        Dim b As Single = rect.Height / 2
 
         lst.Add(New PointF(rect.X, centerY))
         lst.Add(New PointF(centerX, rect.Y))

@@ -164,13 +164,11 @@ Public Class ShapeCone
     End Sub
 
     Private Sub DrawAnchorPoints(g As System.Drawing.Graphics)
-        Dim fillBrush = New SolidBrush(Color.Blue)
         Dim borderPen = New Pen(My.Settings.U_ANCHOR_POINT_COLOR, My.Settings.U_ANCHOR_POINT_BORDER_THICKNESS)
 
         For Each anch In Me._anchor
             g.DrawRectangle(borderPen, anch.objRectangle)
         Next
-        fillBrush.Dispose()
         borderPen.Dispose()
     End Sub
 
@@ -421,7 +419,6 @@ Public Class ShapeCone
 
     Public Overrides Sub Parse(objNav As XPathNavigator)
 
-        Dim strxType As String = objNav.GetAttribute("type", "")
         Me._id = objNav.GetAttribute("id", "")
         Me._parentId = objNav.GetAttribute("parentid", "")
         ' CInt throws on a non-numeric index, start or end.

@@ -209,13 +209,11 @@ Public Class ShapeEllipse
 
     Private Sub DrawAnchorPoints(ByVal g As Graphics)
 
-        Dim brs As Brush = New SolidBrush(Color.Blue)
         Dim anchorPen As Pen = New Pen(My.Settings.U_ANCHOR_POINT_COLOR, My.Settings.U_ANCHOR_POINT_BORDER_THICKNESS)
 
         For Each objAnch As Anchor In _anchor
             g.DrawRectangle(anchorPen, objAnch.objRectangle)
         Next
-        brs.Dispose()
         anchorPen.Dispose()
     End Sub
 
@@ -456,7 +454,6 @@ Public Class ShapeEllipse
     ''' GetAttribute returns an empty string when an attribute is absent.
     ''' </summary>
     Public Overrides Sub Parse(ByVal objNav As XPathNavigator)
-        Dim shapeType As String = objNav.GetAttribute("type", "")
         _id = objNav.GetAttribute("id", "")
         _parentId = objNav.GetAttribute("parentid", "")
         _index = objNav.GetAttribute("index", "")

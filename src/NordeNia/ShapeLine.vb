@@ -265,12 +265,8 @@ Public Class ShapeLine
             Case AnchorPointType.FLEX_LEFT
                 ptNewStart = point
 
-                Dim wi As Integer = _ptEnd.X - ptNewStart.X
-
             Case AnchorPointType.FLEX_RIGHT
                 ptNewEnd = point
-
-                Dim wi As Integer = ptNewEnd.X - _ptStart.X
         End Select
 
         If ptNewStart.X <> -1 Then
@@ -347,7 +343,6 @@ Public Class ShapeLine
     End Sub
 
     Public Overrides Sub Parse(objNav As XPathNavigator)
-        Dim objType As String = objNav.GetAttribute("type", "")
         _id = objNav.GetAttribute("id", "")
         _parentId = objNav.GetAttribute("parentid", "")
         ' A missing attribute comes back as an empty string, and CInt throws on it.

@@ -282,7 +282,6 @@ Namespace NordeNia
             Dim iSquareSize As Integer = 10
             Dim squareSize As New Size(iSquareSize, iSquareSize)
             Dim minPt = MinPoint()
-            Dim maxPt = MaxPoint()
 
             Dim boundarySize As Size = MaxSize()
             ' Each handle square has its top-left corner on its point, so it reaches 10 px right
@@ -319,12 +318,6 @@ Namespace NordeNia
 
 
         Public Overrides Function ContainsPoint(ByVal point As Point) As Boolean
-            Dim objPath As New Drawing2D.GraphicsPath
-            objPath.StartFigure()
-
-            objPath.AddLine(_ptStart, _ptControl)
-            objPath.AddLine(_ptControl, New Point(_ptStart.X + _size.Width, _ptStart.Y + _size.Height))
-
             ' The hit test is this rectangle of _size from _ptStart, grown by the border thickness
             ' on each side. Start (10,10), size 100x0, thickness 2 gives (8,8,104,4).
             Dim myRect As New Rectangle(_ptStart.X, _ptStart.Y, _size.Width, _size.Height)
@@ -365,14 +358,10 @@ Namespace NordeNia
             ' change.
             Dim ptStart As New Point(-1, -1)
             Dim ptEnd As New Point(-1, -1)
-            Dim deltax As Integer
 
             Select Case (whichPoint)
                 Case AnchorPointType.FLEX_LEFT
                     ptStart = point
-
-                    ' calculate the distance from ptEnd to current mouse pointer
-                    deltax = _ptEnd.X - ptStart.X
 
                     ' Set the control point, from the dragged start
                     _ptStart = ptStart
@@ -386,9 +375,6 @@ Namespace NordeNia
 
                 Case AnchorPointType.FLEX_RIGHT
                     ptEnd = point
-
-                    ' calculate the distance from ptStart to current mouse pointer
-                    deltax = ptEnd.X - _ptStart.X
 
                     ' Set the control point, from the dragged end
                     _ptEnd = ptEnd
@@ -442,8 +428,6 @@ Namespace NordeNia
 
 
         Public Overrides Sub Parse(objNav As XPathNavigator)
-            ' Get the shape type
-            Dim shapeType As String = objNav.GetAttribute("type", "")
             _id = objNav.GetAttribute("id", "")
             _parentId = objNav.GetAttribute("parentid", "")
 

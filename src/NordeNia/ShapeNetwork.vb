@@ -293,12 +293,6 @@ Public Class ShapeNetwork
     ''' connection, and the result is only as close as the sampling allows.
     ''' </summary>
     Private Function ShortestLineBetweenEllipses(rect1 As RectangleF, rect2 As RectangleF) As Tuple(Of PointF, PointF)
-        Dim ellipse1 As New GraphicsPath()
-        ellipse1.AddEllipse(rect1)
-
-        Dim ellipse2 As New GraphicsPath()
-        ellipse2.AddEllipse(rect2)
-
         Dim shortestDistance As Single = Single.MaxValue
         Dim closestPoints As Tuple(Of PointF, PointF) = Nothing
 
@@ -503,9 +497,6 @@ Public Class ShapeNetwork
 
     Public Overrides Sub Parse(objNav As System.Xml.XPath.XPathNavigator)
 
-        ' Get the type attribute
-        objNav.GetAttribute("type", "")
-        ' Set DocumentId
         _id = objNav.GetAttribute("id", "")
         _parentId = objNav.GetAttribute("parentid", "")
         ' GetAttribute returns an empty string for a missing attribute. CInt then throws, so

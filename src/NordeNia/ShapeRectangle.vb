@@ -141,12 +141,10 @@ Public Class ShapeRectangle : Inherits ShapeBase
     End Sub
 
     Private Sub DrawAnchorPoints(g As Graphics)
-        Dim brush As New SolidBrush(Color.Blue)
         Dim pen As New Pen(My.Settings.U_ANCHOR_POINT_COLOR, CSng(My.Settings.U_ANCHOR_POINT_BORDER_THICKNESS))
         For Each objAnchor In _anchor
             g.DrawRectangle(pen, objAnchor.objRectangle)
         Next
-        brush.Dispose()
         pen.Dispose()
     End Sub
     Public Overrides Function WithinBoundaries(ByVal point As Point) As Boolean
@@ -394,7 +392,6 @@ Public Class ShapeRectangle : Inherits ShapeBase
     ''' </summary>
     Public Overrides Sub Parse(objNav As Xml.XPath.XPathNavigator)
         'parse properties
-        Dim strType As String = objNav.GetAttribute("type", "")
         Me._id = objNav.GetAttribute("id", "")
         Me._parentId = objNav.GetAttribute("parentid", "")
         Me._index = objNav.GetAttribute("index", "")

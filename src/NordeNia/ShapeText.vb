@@ -1,5 +1,4 @@
 Imports System.Drawing.Drawing2D
-Imports NordeNia.NordeNia
 Imports System.Xml.XPath
 
 
@@ -327,16 +326,13 @@ Public Class ShapeText
 
     Private Sub DrawAnchorPoints(g As Graphics)
 
-        Dim anchorBrush As SolidBrush
         Dim anchorPen As Pen
 
-        anchorBrush = New SolidBrush(Color.Blue)
         anchorPen = New Pen(My.Settings.U_ANCHOR_POINT_COLOR, My.Settings.U_ANCHOR_POINT_BORDER_THICKNESS)
 
         For Each anchorRectangle As Anchor In _anchor
             g.DrawRectangle(anchorPen, anchorRectangle.objRectangle)
         Next
-        anchorBrush.Dispose()
         anchorPen.Dispose()
 
 
@@ -670,9 +666,7 @@ Public Class ShapeText
     Public Overrides Sub Parse(objNav As XPathNavigator)
         Dim attName As String
         Dim attValue As String
-        Dim [type] As String
 
-        [type] = objNav.GetAttribute("type", "")
         _id = objNav.GetAttribute("id", "")
         _parentId = objNav.GetAttribute("parentid", "")
         _index = objNav.GetAttribute("index", "")

@@ -107,12 +107,10 @@ Public Class ShapeTrapezoid
 	End Sub
 
 	Private Sub DrawAnchorPoints(g As Graphics)
-		Dim brush = New SolidBrush(Color.Blue)
 		Dim pen As New Pen(My.Settings.U_ANCHOR_POINT_COLOR, My.Settings.U_ANCHOR_POINT_BORDER_THICKNESS)
 		For Each objAnchorPoint As Anchor In _anchor
 			g.DrawRectangle(pen, objAnchorPoint.objRectangle)
 		Next
-		brush.Dispose()
 		pen.Dispose()
 	End Sub
 
@@ -213,9 +211,6 @@ Public Class ShapeTrapezoid
 		startAnchorLocation.Y = startLocation.Y - 10
 		Dim nAnchorWidth As Integer = 10
 		Dim sizeAnchor As New Size(nAnchorWidth, nAnchorWidth)
-		Dim rec As New Rectangle()
-		rec.Location = startLocation
-		rec.Size = nWidth
 		' Padding of 10 px on each side. A 100x60 shape starting at (10,20) gives (0,10) to
 		' (120,90).
 		_anchorBoundaries = New Rectangle(startAnchorLocation, New Size(nWidth.Width + 20, nWidth.Height + 20))
@@ -308,7 +303,6 @@ Public Class ShapeTrapezoid
 
 	Public Overrides Sub Parse(objNav As XPathNavigator)
 		' GetAttribute returns an empty string for a missing attribute.
-		objNav.GetAttribute("type", "")
 		Me._id = objNav.GetAttribute("id", "")
 
 		Me._parentId = objNav.GetAttribute("parentid", "")

@@ -1,6 +1,5 @@
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
-Imports NordeNia.Commands
 Imports System.Xml.XPath
 Imports System.Xml
 
