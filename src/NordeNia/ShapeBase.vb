@@ -443,10 +443,9 @@ Public MustInherit Class ShapeBase
         xmlShapeName.SetAttribute("start", FromSec)
         xmlShapeName.SetAttribute("end", ToSec)
 
-        Dim m_objType As Type = Me.GetType()
         ' GetProperties returns the public instance properties of the runtime type, including
         ' those of subclasses, and .NET guarantees no order for them.
-        For Each objProperty As Reflection.PropertyInfo In m_objType.GetProperties()
+        For Each objProperty As Reflection.PropertyInfo In Me.GetType().GetProperties()
             Dim strType As String = objProperty.PropertyType.FullName
             Dim xmlItem As XmlElement = xmlDoc.CreateElement("property")
 
@@ -537,8 +536,7 @@ Public MustInherit Class ShapeBase
             swn = DirectCast(Me, ShapeNetwork)
         End If
 
-        Dim m_objType As Type = Me.GetType()
-        For Each objProperty As Reflection.PropertyInfo In m_objType.GetProperties()
+        For Each objProperty As Reflection.PropertyInfo In Me.GetType().GetProperties()
             Dim strType As String = objProperty.PropertyType.FullName
 
             If objProperty.GetValue(Me) IsNot Nothing Then

@@ -180,12 +180,9 @@ Public Class ShapeCone
     End Function
 
     Public Overrides Function GetActiveAnchorPoint(point As Point) As Anchor
-        Dim _a As Anchor
-
         For Each anch As Anchor In Me._anchor
             If anch.objRectangle.Contains(point) Then
-                _a = anch
-                Return _a
+                Return anch
             End If
         Next
 
@@ -196,7 +193,7 @@ Public Class ShapeCone
         Dim ellipseSize = Me.CalculateSize(Me._ptTop, Me._ptBottom, Me._ptLeft, Me._ptRight)
         ' This is the top-left of the ellipse's bounding box: the left point shifted up by half
         ' the height.
-        Dim _ptLight As New Point(Me._ptLeft.X, CInt(Me._ptLeft.Y - (ellipseSize.Height / 2)))
+        Dim ptEllipseTopLeft As New Point(Me._ptLeft.X, CInt(Me._ptLeft.Y - (ellipseSize.Height / 2)))
 
         Dim anchorBound As New Point
         ' The hit area is the ellipse box padded by 10 px on every side, hence the 20 px added to
@@ -204,20 +201,20 @@ Public Class ShapeCone
         anchorBound.X = Me._ptLeft.X - 10
         anchorBound.Y = CInt(Me._ptLeft.Y - (ellipseSize.Height / 2) - 10)
 
-        Dim _normalSize As Integer = 10
-        Dim anchorSize As New Size(_normalSize, _normalSize)
+        Dim anchorSide As Integer = 10
+        Dim anchorSize As New Size(anchorSide, anchorSide)
 
-        Dim _rect As New Rectangle
-        _rect.Location = _ptLight
-        _rect.Size = ellipseSize
+        Dim ellipseRect As New Rectangle
+        ellipseRect.Location = ptEllipseTopLeft
+        ellipseRect.Size = ellipseSize
 
-        Dim _boundRect As New Rectangle(anchorBound, New Size(ellipseSize.Width + 20, ellipseSize.Height + 20))
+        Dim boundRect As New Rectangle(anchorBound, New Size(ellipseSize.Width + 20, ellipseSize.Height + 20))
 
         ' WithinBoundaries tests this padded box, not the ellipse, so clicks near the anchors
         ' still select the shape.
-        Me._anchorBoundaries = _boundRect
+        Me._anchorBoundaries = boundRect
 
-        Dim _ellipseTangentPoints = Me.CalculateEllipseTangentPoints(_rect)
+        Dim ellipseTangentPoints = Me.CalculateEllipseTangentPoints(ellipseRect)
 
         Me._anchor.Clear()
 
@@ -226,28 +223,28 @@ Public Class ShapeCone
 
         ' Tangent points are taken in the order left, top, right, bottom, the same order
         ' SetNewPoints relies on.
-        For Each pt In _ellipseTangentPoints
-            Dim _ptTangent = PointFToPoint(pt)
+        For Each pt In ellipseTangentPoints
+            Dim ptTangent = PointFToPoint(pt)
 
             ' Shifting by half of 10 centres each 10x10 anchor square on its tangent point.
-            _ptTangent.X = CInt(_ptTangent.X - (_normalSize / 2))
-            _ptTangent.Y = CInt(_ptTangent.Y - (_normalSize / 2))
+            ptTangent.X = CInt(ptTangent.X - (anchorSide / 2))
+            ptTangent.Y = CInt(ptTangent.Y - (anchorSide / 2))
 
             Select Case index
                 Case 0
-                    Dim rect = New Rectangle(_ptTangent, anchorSize)
+                    Dim rect = New Rectangle(ptTangent, anchorSize)
                     newAnchor = New Anchor(rect, AnchorPointType.LEFT)
                     Exit Select
                 Case 1
-                    Dim rect = New Rectangle(_ptTangent, anchorSize)
+                    Dim rect = New Rectangle(ptTangent, anchorSize)
                     newAnchor = New Anchor(rect, AnchorPointType.TOP_CENTER)
                     Exit Select
                 Case 2
-                    Dim rect = New Rectangle(_ptTangent, anchorSize)
+                    Dim rect = New Rectangle(ptTangent, anchorSize)
                     newAnchor = New Anchor(rect, AnchorPointType.RIGHT)
                     Exit Select
                 Case 3
-                    Dim rect = New Rectangle(_ptTangent, anchorSize)
+                    Dim rect = New Rectangle(ptTangent, anchorSize)
                     newAnchor = New Anchor(rect, AnchorPointType.BOTTOM_CENTER)
                     Exit Select
             End Select
@@ -276,15 +273,13 @@ Public Class ShapeCone
         ' newLocation is the new centre. A target with a negative coordinate leaves the shape
         ' where it is.
         If newLocation.X >= 0 And newLocation.Y >= 0 Then
-            Dim current_backup = Me._ptCenter
+            Dim oldCenter = Me._ptCenter
 
-            Dim deltaX = newLocation.X - current_backup.X
-            Dim deltaY = newLocation.Y - current_backup.Y
+            Dim deltaX = newLocation.X - oldCenter.X
+            Dim deltaY = newLocation.Y - oldCenter.Y
 
-            'Set the New point beng diplaced
-
-            Me._ptCenter.X = current_backup.X + deltaX
-            Me._ptCenter.Y = current_backup.Y + deltaY
+            Me._ptCenter.X = oldCenter.X + deltaX
+            Me._ptCenter.Y = oldCenter.Y + deltaY
 
             ' Every point moves by the same delta, so the size is unchanged.
             Me._ptLeft.X += deltaX
@@ -398,19 +393,19 @@ Public Class ShapeCone
     End Function
 
     Public Overrides Sub Apply(ptStart As Point, ptEnd As Point)
-        Dim _ptStart As Point
-        Dim _ptEnd As Point
+        Dim pointStart As Point
+        Dim pointEnd As Point
         ' Only X is ordered; Y keeps the direction of the drag.
         If ptStart.X > ptEnd.X Then
-            _ptStart = ptEnd
-            _ptEnd = ptStart
+            pointStart = ptEnd
+            pointEnd = ptStart
         Else
-            _ptStart = ptStart
-            _ptEnd = ptEnd
+            pointStart = ptStart
+            pointEnd = ptEnd
         End If
 
-        Me._ptCenter = _ptStart
-        Me._size = Me.CalculateSize(_ptStart, _ptEnd)
+        Me._ptCenter = pointStart
+        Me._size = Me.CalculateSize(pointStart, pointEnd)
         Dim rect As Rectangle = New Rectangle(Me._ptCenter, Me._size)
         Me.SetNewPoints(rect)
         Me.CalculateCenterPoint()
@@ -426,10 +421,10 @@ Public Class ShapeCone
         Me.FromSec = CInt(objNav.GetAttribute("start", ""))
         Me.ToSec = CInt(objNav.GetAttribute("end", ""))
 
-        Dim _elemProps = objNav.Select("property")
+        Dim elemProps = objNav.Select("property")
 
-        Do While _elemProps.MoveNext()
-            Dim objps = _elemProps.Current
+        Do While elemProps.MoveNext()
+            Dim objps = elemProps.Current
             Dim strName = objps.GetAttribute("name", "")
             Dim strVal = objps.GetAttribute("value", "")
 
@@ -454,7 +449,7 @@ Public Class ShapeCone
                     Me._borderColor = ParseColor(strVal)
                 Case "BorderDashStyle"
                     ' Enum.Parse expects a DashStyle name and throws on one it does not know.
-                    Me._borderDashStyle = CType(CInt([Enum].Parse(GetType(DashStyle), strVal)), DashStyle)
+                    Me._borderDashStyle = CType([Enum].Parse(GetType(DashStyle), strVal), DashStyle)
                 Case "FillColor"
                     Me._fillColor = ParseColor(strVal)
                 Case "FillOpacity"

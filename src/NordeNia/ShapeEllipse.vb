@@ -252,16 +252,16 @@ Public Class ShapeEllipse
         ' (10,20).
         Dim anchorTopLeft = New Point(_ptLeft.X, _ptLeft.Y - sizeShape.Height / 2)
         Dim boundariesTopLeft As Point = New Point(_ptLeft.X, _ptLeft.Y - sizeShape.Height / 2)
-        Dim _anchorSize As Integer = 10
-        Dim squareAnchorPointSize As Size = New Size(_anchorSize, _anchorSize)
+        Dim anchorSize As Integer = 10
+        Dim squareAnchorPointSize As Size = New Size(anchorSize, anchorSize)
         Dim rect As Rectangle
 
         rect.Location = anchorTopLeft
         rect.Size = sizeShape
 
         ' The extra 20 pixels extend the area only to the right and downward.
-        Dim anchorAreaBondaries As Rectangle = New Rectangle(boundariesTopLeft, New Size(sizeShape.Width + 20, sizeShape.Height + 20))
-        _anchorBoundaries = anchorAreaBondaries
+        Dim anchorAreaBoundaries As Rectangle = New Rectangle(boundariesTopLeft, New Size(sizeShape.Width + 20, sizeShape.Height + 20))
+        _anchorBoundaries = anchorAreaBoundaries
 
         Dim lstPointsTangent As List(Of PointF) = CalculateEllipseTangentPoints(rect)
         _anchor.Clear()
@@ -270,8 +270,8 @@ Public Class ShapeEllipse
         For Each tangentPoint As PointF In lstPointsTangent
             Dim anchorLocation As Point = Utilities.PointFToPoint(tangentPoint)
             ' Shifts each handle by half its size so it is centered on its tangent point.
-            anchorLocation.X -= _anchorSize / 2
-            anchorLocation.Y -= _anchorSize / 2
+            anchorLocation.X -= anchorSize / 2
+            anchorLocation.Y -= anchorSize / 2
             Select Case counter
                 Case 0
                     Dim myRect = New Rectangle(anchorLocation, squareAnchorPointSize)

@@ -191,9 +191,8 @@ Public Class ShapeLine
 
     Public Sub SetAnchorPoints(g As Graphics)
         Dim anchorSize As Integer = 10
-        Dim CONST_ANCHOR_SIZE As New Size(anchorSize, anchorSize)
+        Dim squareAnchorSize As New Size(anchorSize, anchorSize)
         Dim minP As Point = MinPoint()
-        Dim maxP As Point = MaxPoint()
         Dim maxSz As Size = MaxSize()
         maxSz.Width += anchorSize * 2
         maxSz.Height += anchorSize * 2
@@ -201,8 +200,8 @@ Public Class ShapeLine
 
         ' Each handle's top-left corner sits on its point, so the 10x10 square lies right of and
         ' below the point.
-        Dim rectTopLeft As Rectangle = New Rectangle(_ptStart, CONST_ANCHOR_SIZE)
-        Dim rectBottomRight As Rectangle = New Rectangle(_ptEnd, CONST_ANCHOR_SIZE)
+        Dim rectTopLeft As Rectangle = New Rectangle(_ptStart, squareAnchorSize)
+        Dim rectBottomRight As Rectangle = New Rectangle(_ptEnd, squareAnchorSize)
 
         Dim top As Anchor = New Anchor(rectTopLeft, AnchorPointType.FLEX_LEFT)
         Dim bottom As Anchor = New Anchor(rectBottomRight, AnchorPointType.FLEX_RIGHT)
@@ -351,46 +350,46 @@ Public Class ShapeLine
         FromSec = CInt(objNav.GetAttribute("start", ""))
         ToSec = CInt(objNav.GetAttribute("end", ""))
 
-        Dim objNInter As XPathNodeIterator
-        objNInter = objNav.Select("property")
-        While objNInter.MoveNext()
-            Dim objProp As XPathNavigator = objNInter.Current
-            Dim objName As String = objProp.GetAttribute("name", "")
-            Dim objValue As String = objProp.GetAttribute("value", "")
+        Dim objIterator As XPathNodeIterator
+        objIterator = objNav.Select("property")
+        While objIterator.MoveNext()
+            Dim objProp As XPathNavigator = objIterator.Current
+            Dim strName As String = objProp.GetAttribute("name", "")
+            Dim strValue As String = objProp.GetAttribute("value", "")
 
 
             ' Unknown property names are skipped, and absent properties keep their current values.
             ' Enum.Parse accepts a name or a number and throws on anything else.
-            Select Case objName
+            Select Case strName
                 Case "PtStart"
-                    _ptStart = Utilities.ParsePoint(objValue)
+                    _ptStart = Utilities.ParsePoint(strValue)
 
                 Case "PtCenter"
-                    _ptCenter = Utilities.ParsePoint(objValue)
+                    _ptCenter = Utilities.ParsePoint(strValue)
 
                 Case "PtEnd"
-                    _ptEnd = Utilities.ParsePoint(objValue)
+                    _ptEnd = Utilities.ParsePoint(strValue)
 
                 Case "Size"
-                    _size = Utilities.ParseSize(objValue)
+                    _size = Utilities.ParseSize(strValue)
 
                 Case "BorderOpacity"
-                    _borderOpacity = Integer.Parse(objValue)
+                    _borderOpacity = Integer.Parse(strValue)
 
                 Case "BorderThickness"
-                    _borderThickness = Integer.Parse(objValue)
+                    _borderThickness = Integer.Parse(strValue)
 
                 Case "BorderColor"
-                    _borderColor = Utilities.ParseColor(objValue)
+                    _borderColor = Utilities.ParseColor(strValue)
 
                 Case "BorderDashStyle"
-                    _borderDashStyle = CType(CInt([Enum].Parse(GetType(System.Drawing.Drawing2D.DashStyle), objValue)), DashStyle)
+                    _borderDashStyle = CType([Enum].Parse(GetType(DashStyle), strValue), DashStyle)
 
                 Case "StartCap"
-                    _startCap = CType(CInt([Enum].Parse(GetType(LineCapStyle), objValue)), LineCapStyle)
+                    _startCap = CType([Enum].Parse(GetType(LineCapStyle), strValue), LineCapStyle)
 
                 Case "EndCap"
-                    _endCap = CType(CInt([Enum].Parse(GetType(LineCapStyle), objValue)), LineCapStyle)
+                    _endCap = CType([Enum].Parse(GetType(LineCapStyle), strValue), LineCapStyle)
             End Select
         End While
 

@@ -508,11 +508,11 @@ Public Class ShapeNetwork
         ' Get all property nodes and set their values based on the property name
         Dim objProperties As XPathNodeIterator = objNav.Select("property")
         While objProperties.MoveNext()
-            Dim objNavPropert As XPathNavigator = objProperties.Current
+            Dim objNavProperty As XPathNavigator = objProperties.Current
 
             ' Loop through each property node and set the corresponding object field 
-            Dim strName As String = objNavPropert.GetAttribute("name", "")
-            Dim strValue As String = objNavPropert.GetAttribute("value", "")
+            Dim strName As String = objNavProperty.GetAttribute("name", "")
+            Dim strValue As String = objNavProperty.GetAttribute("value", "")
 
             ' Names not listed here are ignored. Values are written to fields directly, bypassing
             ' the property setters, so nothing is pushed to nodes or lines at this point.

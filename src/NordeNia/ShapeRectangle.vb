@@ -117,10 +117,10 @@ Public Class ShapeRectangle : Inherits ShapeBase
         Dim origin As New Point(startX, startY)
         Dim rectSize As New Size(width, height)
 
-        Dim _rect As New Rectangle(origin, rectSize)
+        Dim rect As New Rectangle(origin, rectSize)
 
         Dim path As New GraphicsPath
-        path.AddRectangle(_rect)
+        path.AddRectangle(rect)
 
         ' A GDI+ pen of width 0 still draws a one-pixel line, so a zero thickness is skipped to
         ' leave no border at all.
@@ -141,7 +141,7 @@ Public Class ShapeRectangle : Inherits ShapeBase
     End Sub
 
     Private Sub DrawAnchorPoints(g As Graphics)
-        Dim pen As New Pen(My.Settings.U_ANCHOR_POINT_COLOR, CSng(My.Settings.U_ANCHOR_POINT_BORDER_THICKNESS))
+        Dim pen As New Pen(My.Settings.U_ANCHOR_POINT_COLOR, My.Settings.U_ANCHOR_POINT_BORDER_THICKNESS)
         For Each objAnchor In _anchor
             g.DrawRectangle(pen, objAnchor.objRectangle)
         Next
@@ -175,7 +175,6 @@ Public Class ShapeRectangle : Inherits ShapeBase
 
     Public Sub SetAnchorPoints(ByVal g As Graphics)
         Dim shapeSize = CalculateSize()
-        Dim startPoint As New Point(_ptTopLeft.X, _ptTopLeft.Y)
         Dim originAnchorBoundaries As New Point With {
             .X = _ptTopLeft.X - 10,
             .Y = _ptTopLeft.Y - 10
@@ -183,10 +182,6 @@ Public Class ShapeRectangle : Inherits ShapeBase
 
         Dim anchorSize As Integer = 10
         Dim anchorSizeObj As New Size(anchorSize, anchorSize)
-        Dim rctObjAnchorPoints As New Rectangle With {
-            .Location = startPoint,
-            .Size = shapeSize
-        }
 
         ' The hit area is padded 10 px on each side so that the outer half of each handle is still
         ' a hit. Top-left (50,40) and size 100x60 give (40,30) 120x80.
@@ -421,11 +416,11 @@ Public Class ShapeRectangle : Inherits ShapeBase
                 Case "BorderThickness"
                     Me._borderThickness = Integer.Parse(strValue)
                 Case "BorderColor"
-                    Me._borderColor = (Utilities.ParseColor(strValue))
+                    Me._borderColor = Utilities.ParseColor(strValue)
                 Case "BorderDashStyle"
                     ' Enum.Parse is case-sensitive here and throws on a name DashStyle does not
                     ' define.
-                    Me._borderDashStyle = CInt([Enum].Parse(GetType(DashStyle), strValue))
+                    Me._borderDashStyle = CType([Enum].Parse(GetType(DashStyle), strValue), DashStyle)
                 Case "FillColor"
                     Me._fillColor = Utilities.ParseColor(strValue)
                 Case "FillOpacity"

@@ -409,8 +409,6 @@ Public Class ShapeText
 
         ptls = CalculateEllipseTangentPoints(arcRect)
 
-        'I never really used a function that can be so simplified to this shape rectangle
-        'but instead, I used a more common research
         _anchor.Clear()
         Dim i As Integer
         Dim anchorPoint As Anchor
@@ -484,26 +482,25 @@ Public Class ShapeText
         ' Moves to a negative X or Y are ignored, and the shape stays where it was.
         If newLocation.X >= 0 And newLocation.Y >= 0 Then
 
-            'now we must also move our bounding rectangle points
-            'moving left and right points is easy, just use sumvector(l1) to each _ptleft, _ptright.x1 , y1, _ptleft , _ptright
-            Dim difference As Point
+            ' The four bounding points move by the same offset as the centre.
+            Dim oldCenter As Point
 
-            difference = _ptCenter
+            oldCenter = _ptCenter
 
-            Dim scx As Integer = newLocation.X - difference.X
-            Dim scy As Integer = newLocation.Y - difference.Y
+            Dim dx As Integer = newLocation.X - oldCenter.X
+            Dim dy As Integer = newLocation.Y - oldCenter.Y
 
-            _ptCenter.X = difference.X + scx
-            _ptCenter.Y = difference.Y + scy
+            _ptCenter.X = oldCenter.X + dx
+            _ptCenter.Y = oldCenter.Y + dy
 
-            _ptLeft.X += scx
-            _ptLeft.Y += scy
-            _ptRight.X += scx
-            _ptRight.Y += scy
-            _ptTop.X += scx
-            _ptTop.Y += scy
-            _ptBottom.X += scx
-            _ptBottom.Y += scy
+            _ptLeft.X += dx
+            _ptLeft.Y += dy
+            _ptRight.X += dx
+            _ptRight.Y += dy
+            _ptTop.X += dx
+            _ptTop.Y += dy
+            _ptBottom.X += dx
+            _ptBottom.Y += dy
 
         End If
 
@@ -630,10 +627,6 @@ Public Class ShapeText
         Dim topLeft As Point
         Dim bottomRight As Point
 
-        'we only know that this is left since
-        'TEXT IS STATIC ITS PROPERTIES be in fixed form (like a triangle, calligraphy, likewise, a point will do)
-        'we apply one point and just make other point dependent on this main point
-
         If ptStart.X > ptEnd.X Then
             topLeft = ptEnd
             bottomRight = ptStart
@@ -672,12 +665,12 @@ Public Class ShapeText
         _index = objNav.GetAttribute("index", "")
         FromSec = objNav.GetAttribute("start", "")
         ToSec = objNav.GetAttribute("end", "")
-        Dim ata As XPathNodeIterator = objNav.Select("property")
+        Dim propertyIterator As XPathNodeIterator = objNav.Select("property")
 
-        While ata.MoveNext()
-            Dim xn As XPathNavigator = ata.Current
-            attName = xn.GetAttribute("name", "")
-            attValue = xn.GetAttribute("value", "")
+        While propertyIterator.MoveNext()
+            Dim propertyNav As XPathNavigator = propertyIterator.Current
+            attName = propertyNav.GetAttribute("name", "")
+            attValue = propertyNav.GetAttribute("value", "")
 
             Select Case attName
                 Case "PtLeft"
@@ -726,7 +719,7 @@ Public Class ShapeText
                     _fontOpacity = Integer.Parse(attValue)
 
                 Case "TextAlign"
-                    _textAlign = TextAlign.Parse(GetType(TextAlign), attValue)
+                    _textAlign = [Enum].Parse(GetType(TextAlign), attValue)
 
                 Case "StringText"
                     _stringText = attValue

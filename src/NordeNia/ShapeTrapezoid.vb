@@ -199,11 +199,11 @@ Public Class ShapeTrapezoid
 	End Sub
 
 	Public Sub SetAnchorPoints(g As Graphics)
-		Dim nWidth As Size = CalculateSize()
+		Dim shapeSize As Size = CalculateSize()
 		' A zero width, as with a vertical line, is widened to 100 so the hit rectangle still has
 		' area.
-		If nWidth.Width = 0 Then
-			nWidth = New Size(100, nWidth.Height)
+		If shapeSize.Width = 0 Then
+			shapeSize = New Size(100, shapeSize.Height)
 		End If
 		Dim startLocation = GetMinPoint(New Point() {_ptTopLeft, _ptBottomLeft, _ptTopRight, _ptBottomRight})
 		Dim startAnchorLocation = New Point()
@@ -213,7 +213,7 @@ Public Class ShapeTrapezoid
 		Dim sizeAnchor As New Size(nAnchorWidth, nAnchorWidth)
 		' Padding of 10 px on each side. A 100x60 shape starting at (10,20) gives (0,10) to
 		' (120,90).
-		_anchorBoundaries = New Rectangle(startAnchorLocation, New Size(nWidth.Width + 20, nWidth.Height + 20))
+		_anchorBoundaries = New Rectangle(startAnchorLocation, New Size(shapeSize.Width + 20, shapeSize.Height + 20))
 		Dim lstPoints = New List(Of Point)()
 		lstPoints.AddRange({_ptTopLeft, _ptTopRight, _ptBottomLeft, _ptBottomRight})
 		' The list is cleared first, so repeated calls do not pile up handles.

@@ -104,14 +104,10 @@ Namespace NordeNia
 
         'to update indicies when a shapes order changes
         Private Sub UpdateIndicies()
-            Dim objTemp As ShapeBase
-
             ' Renumbers every shape after a removal or move so that Index matches its position
             ' again.
             For i As Integer = 0 To MyBase.Count - 1
-                objTemp = MyBase.Item(i)
-                objTemp.Index = i
-                MyBase.Item(i) = objTemp
+                MyBase.Item(i).Index = i
             Next
         End Sub
 
@@ -141,9 +137,9 @@ Namespace NordeNia
                 If objShape.ParentId <> "" Then
                     'resize shape
                     objShape.Resize(objMouse, objAnchorPoint.Type, objGraphics)
-                    Dim objNework As ShapeNetwork = GetNetwork(objShape.ParentId)
-                    If objNework IsNot Nothing Then
-                        objNework.RefreshConnections()
+                    Dim objNetwork As ShapeNetwork = GetNetwork(objShape.ParentId)
+                    If objNetwork IsNot Nothing Then
+                        objNetwork.RefreshConnections()
                         _state.AddCurrentState(Me)
                     End If
                 Else
