@@ -11,7 +11,7 @@ Public Class FormAppVersion
 
         _version = API.GetKSAPI.Version
 
-        LblVersion.Text = $"Version {_version.bl} of {My.Application.Info.ProductName} is available"
+        LblVersion.Text = $"Version {_version.LatestVersion} of {My.Application.Info.ProductName} is available"
         LblReleaseDate.Text = $"Released on {_version.ReleaseDate.ToString("yyyy-MM-dd")}"
     End Sub
 

@@ -36,7 +36,7 @@ Public Class FormLogin
             Exit Sub
         End If
 
-        If My.Application.Info.Version.ToString() <> GetKSAPI.Version.bl Then
+        If My.Application.Info.Version.ToString() <> GetKSAPI.Version.LatestVersion Then
 
             Me._bCheckVersion = True
 

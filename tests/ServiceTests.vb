@@ -7,7 +7,7 @@ Public Class ServiceTests
     Public Sub GetVersionReturnsTheServiceVersion()
         API.Initialize()
         Assert.True(API.GetKSAPI.GetVersion())
-        Assert.Equal(AppFixture.ServiceVersion, API.GetKSAPI.Version.bl)
+        Assert.Equal(AppFixture.ServiceVersion, API.GetKSAPI.Version.LatestVersion)
         Assert.Equal(New Date(2026, 12, 1), API.GetKSAPI.Version.ReleaseDate)
         Assert.Equal("http://127.0.0.1:8751/x64", API.GetKSAPI.Version.DownloadUrl)
     End Sub

@@ -143,7 +143,6 @@ Public Class API
         _param.Clear()
         Dim strResult As String = _objWM.SendData(strURL, _param)
         If check(strResult) Then
-            Dim xDoc = New XmlDocument()
             Dim xNav As XPathNavigator = JsonConvert.DeserializeXmlNode(strResult).CreateNavigator()
             Dim result As String = xNav.SelectSingleNode("/root/result").ToString()
             If Not CBool(result) Then

@@ -36,7 +36,6 @@ Public Class Export
 
     Private Sub ExportParts()
         Dim progressPercentage As Integer
-        Dim totalItems As Integer = _commands.Count() + 1
         For i As Integer = 0 To _commands.Count() - 1
             progressPercentage = (CInt((((i + 1) / _totalFilesToExport) * 100)))
             RaiseEventProgress(progressPercentage)

@@ -111,8 +111,7 @@ Public MustInherit Class ExportBase
         Dim overlayImage = CreateWatermark()
         ' The watermark is the size of the project frame, so placing it at 0,0 covers the video
         ' without scaling.
-        Dim fNewFrameInLastVideo = $"ffmpeg -y -i {Utilities.Quote(inputVideo)} -i {Utilities.Quote(overlayImage)} -filter_complex ""overlay=x=0:y=0"" {Utilities.Quote(output)}"
-        Return fNewFrameInLastVideo
+        Return $"ffmpeg -y -i {Utilities.Quote(inputVideo)} -i {Utilities.Quote(overlayImage)} -filter_complex ""overlay=x=0:y=0"" {Utilities.Quote(output)}"
     End Function
 
     ''' <summary>
@@ -179,7 +178,7 @@ Public MustInherit Class ExportBase
 
         Finally
             If g IsNot Nothing Then
-                CType(g, IDisposable).Dispose()
+                g.Dispose()
             End If
         End Try
 

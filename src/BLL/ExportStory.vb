@@ -21,7 +21,6 @@ Public Class ExportStory
             ' files are written.
             DeleteFiles("*")
 
-            Dim tmpDirecrory As String = Utilities.CreateTempPath() & "\" & objProject.Name
             _commands.Clear()
             Dim frameCount As Integer = 0
             For Each objScene As Scene In _project.Scenes
@@ -29,7 +28,7 @@ Public Class ExportStory
                     ' The counter runs across all scenes, so clip names are unique in the shared
                     ' folder.
                     frameCount += 1
-                    Dim objCmd As FFMPEGCommand = objFrame.GenerateFFmpegCommand(tmpDirecrory, $"Frame__{frameCount}.mp4")
+                    Dim objCmd As FFMPEGCommand = objFrame.GenerateFFmpegCommand(_tmpDirectory, $"Frame__{frameCount}.mp4")
                     _commands.Add(objCmd)
                 Next
             Next
@@ -52,11 +51,11 @@ Public Class ExportStory
     Private Sub ExportParts()
         Dim numFrames As Integer = _commands.Count
 
-        Dim index As Integer
+        Dim progressPercentage As Integer
         For i As Integer = 0 To _commands.Count - 1
             ' For example, with 4 clips the first one reports 25.
-            index = CInt(((i + 1) / numFrames) * 100)
-            RaiseEventProgress(index)
+            progressPercentage = CInt(((i + 1) / numFrames) * 100)
+            RaiseEventProgress(progressPercentage)
 
             Dim cmd = _commands(i).Command
             ' Lets the Windows Forms message queue run, so Progress handlers can repaint before

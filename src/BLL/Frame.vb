@@ -220,8 +220,7 @@ Public Class Frame
     Public Function GenerateFFmpegCommand(ByVal folder As String, ByVal output As String) As FFMPEGCommand
         Dim outputVideoPath As String = $"{folder}\{output}.mp4"
 
-        Dim tempDirectory As String = folder
-        Dim bgImagePath = $"{tempDirectory}\{_id}__bg.png"
+        Dim bgImagePath = $"{folder}\{_id}__bg.png"
         ' The background may be missing after Parse or the parameterless constructor, so it is
         ' extracted only when first needed.
         If _bgImage Is Nothing Then
@@ -235,9 +234,9 @@ Public Class Frame
 
             ' File names use the frame Id plus the shape Index. Two shapes with the same Index in
             ' one frame would overwrite each other's PNG.
-            Dim overlayImgePath = $"{tempDirectory}\{_id}__{objShape.Index}.png"
-            CreateOverlayImage(objShape, overlayImgePath)
-            arrImagePaths.Add(overlayImgePath)
+            Dim overlayImagePath = $"{folder}\{_id}__{objShape.Index}.png"
+            CreateOverlayImage(objShape, overlayImagePath)
+            arrImagePaths.Add(overlayImagePath)
         Next
 
         Dim sbInputs As New System.Text.StringBuilder()
@@ -273,9 +272,9 @@ Public Class Frame
             End If
         Next
 
-        Dim figmpegCmd As String = $"ffmpeg -y {sbInputs.ToString()}{sbFilters.ToString()}"" {sOutput}"
+        Dim ffmpegCmd As String = $"ffmpeg -y {sbInputs.ToString()}{sbFilters.ToString()}"" {sOutput}"
 
-        Return New FFMPEGCommand(figmpegCmd, outputVideoPath)
+        Return New FFMPEGCommand(ffmpegCmd, outputVideoPath)
 
     End Function
 
@@ -410,8 +409,7 @@ Public Class Frame
         _endTime = objNav.GetAttribute("to", "")
         _videoPath = objNav.GetAttribute("videopath", "")
 
-        Dim objNav2 = objNav.SelectSingleNode("shapes")
-        _shapes.Parse(objNav2)
+        _shapes.Parse(objNav.SelectSingleNode("shapes"))
 
         ' The shapes are parsed first, so unset times come from this frame's own shapes.
         If _startTime = 0 Then

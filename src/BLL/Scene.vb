@@ -84,12 +84,12 @@ Public Class Scenes
             objScenesNav = objNav.Select("scene")
             While objScenesNav.MoveNext
                 objSceneNav = objScenesNav.Current
-                strId = objSceneNav.GetAttribute("id", "").ToString()
-                intIndex = CInt(objSceneNav.GetAttribute("index", "").ToString())
-                strFromPoint = objSceneNav.GetAttribute("frompoint", "").ToString()
-                strToPoint = objSceneNav.GetAttribute("topoint", "").ToString()
-                sngFromSec = CSng(objSceneNav.GetAttribute("from", "").ToString())
-                sngToSec = CSng(objSceneNav.GetAttribute("to", "").ToString())
+                strId = objSceneNav.GetAttribute("id", "")
+                intIndex = CInt(objSceneNav.GetAttribute("index", ""))
+                strFromPoint = objSceneNav.GetAttribute("frompoint", "")
+                strToPoint = objSceneNav.GetAttribute("topoint", "")
+                sngFromSec = CSng(objSceneNav.GetAttribute("from", ""))
+                sngToSec = CSng(objSceneNav.GetAttribute("to", ""))
                 objScene = New Scene(strId, sngFromSec, sngToSec) With {
                     .Id = strId,
                     .Index = intIndex,

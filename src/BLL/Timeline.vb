@@ -192,20 +192,19 @@ Public Class Timeline
                 Dim subHeight As Single = (_largeScaleCanvas) / _smallScale
                 For j = 1 To _smallScale
                     ' The six sub-ticks split one major interval, and j = 6 lands on the next
-                    ' major tick. Here endY holds the end x coordinate and endX the end y, a third
-                    ' of the tick height.
+                    ' major tick. A sub-tick is a third of the tick height.
                     Dim startX As Single = dblScale + subHeight * j
                     Dim startY As Single = 1
-                    Dim endY As Single = dblScale + subHeight * j
-                    Dim endX As Single = intHeight / 3
+                    Dim endX As Single = dblScale + subHeight * j
+                    Dim endY As Single = intHeight / 3
 
                     startX += _offsetStart
-                    endY += _offsetStart
+                    endX += _offsetStart
 
                     If startX > dblScale + _largeScaleCanvas + _offsetStart Then
                         Exit For
                     End If
-                    Graphic.DrawLine(objPen, startX, startY, endY, endX)
+                    Graphic.DrawLine(objPen, startX, startY, endX, endY)
                 Next
 
                 ' The label is StartSec plus the tick offset in seconds, divided by 60 and rounded
@@ -231,8 +230,8 @@ Public Class Timeline
             End If
 
             If Not (_currentFrameLine.X1 = 0 And _currentFrameLine.X2 = 0) Then
-                Dim redPen = New Pen(Color.DarkGreen, 2)
-                Graphic.DrawLine(redPen, _currentFrameLine.X1, _currentFrameLine.Y1, _currentFrameLine.X2, _currentFrameLine.Y2)
+                Dim greenPen = New Pen(Color.DarkGreen, 2)
+                Graphic.DrawLine(greenPen, _currentFrameLine.X1, _currentFrameLine.Y1, _currentFrameLine.X2, _currentFrameLine.Y2)
             End If
 
             If Not (_currentTimeLine.X1 = 0 And _currentTimeLine.X2 = 0) Then
@@ -367,8 +366,6 @@ Public Class Timeline
 
         For i = 0 To _project.Scenes.Count - 1
             Dim objScene As Scene = _project.Scenes(i)
-            Dim dblStartSceneX As Single = ConvertFromVideoToCanvas(objScene.FromSec - intStartSec) + _offsetStart
-            Dim dblFirstScene = _offsetStart
             Dim startScene As Single = objScene.FromPoint.X
             Dim endScene As Single = objScene.ToPoint.X
 

@@ -23,7 +23,7 @@ Public Class Version
         End Set
     End Property
 
-    Public Property bl As String
+    Public Property LatestVersion As String
         Get
             Return _version
         End Get

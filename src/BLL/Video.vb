@@ -2,7 +2,6 @@ Imports OpenCvSharp
 Imports OpenCvSharp.Extensions
 Imports System.Drawing.Imaging
 Imports System.Drawing
-Imports NordeNia.BLL
 Imports System.IO
 
 Namespace BLL
