@@ -101,16 +101,15 @@ Public Class FormAddScene
         End If
 
         For I = 0 To _currentScene.Frames.Count - 1
-            Dim rashFrame = _currentScene.Frames(I)
-            If Utilities.FrameNumber2Sec(CInt(rashFrame.FrameNumber), CSng(_project.Video.Fps)) > _tmEnd.TotalSeconds Then
+            Dim objFrame = _currentScene.Frames(I)
+            If Utilities.FrameNumber2Sec(CInt(objFrame.FrameNumber), CSng(_project.Video.Fps)) > _tmEnd.TotalSeconds Then
                 Dim rs As DialogResult = MessageBox.Show("Frames have been detected after the time you last edited the scene. Would you like to automatically set the scene's end time?", "Confirm", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                 Select Case rs
                     Case Windows.Forms.DialogResult.Yes
                         ' TimeSpan counts 100-nanosecond ticks, so 10,000,000 ticks make one
                         ' second. EndTime is taken as seconds plus one: EndTime 12 gives 13 s, or
                         ' 130,000,000 ticks.
-                        Dim aa As Long = 10000000L
-                        Dim endTime = (rashFrame.EndTime + 1) * aa
+                        Dim endTime = (objFrame.EndTime + 1) * TimeSpan.TicksPerSecond
                         _tmEnd = New TimeSpan(endTime)
                         DialogResult = Windows.Forms.DialogResult.OK
                     Case Windows.Forms.DialogResult.Cancel

@@ -125,7 +125,7 @@ Public Class FormMain
         'Open form draw with the given fram for editing
         If Not sender Is Nothing Then
             Dim imageFrame As PictureBoxOverlay = CType(sender, PictureBoxOverlay)
-            Dim objFrame As BLL.Frame = (CType(imageFrame.Tag, BLL.Frame))
+            Dim objFrame As BLL.Frame = CType(imageFrame.Tag, BLL.Frame)
             Using formDraw As New FormDraw(_project.Video, objFrame)
                 _currentScene = _project.Scenes.GetSceneByID(objFrame.SceneId)
                 formDraw.Frame = objFrame
@@ -135,7 +135,7 @@ Public Class FormMain
                     objFrame = CType(formDraw.Frame.Clone, BLL.Frame)
                     _currentScene = _project.Scenes.GetSceneByID(objFrame.SceneId)
 
-                    imageFrame.Image = (objFrame.Image)
+                    imageFrame.Image = objFrame.Image
                     imageFrame.Width = GetImageWidth(imageFrame.Image)
                     imageFrame.Height = PnlFrames.Height
                     imageFrame.SizeMode = PictureBoxSizeMode.StretchImage
@@ -406,10 +406,10 @@ Public Class FormMain
     ''' </summary>
     Private Function GetCurrentScene(ByVal intFrameNumber As Integer) As BLL.Scene
         For Each objScene In _project.Scenes
-            Dim intStartFram As Integer = Utilities.TimeToFrameNumber(objScene.FromSec * 1000, _project.Video.Fps)
-            Dim intEndFram As Integer = Utilities.TimeToFrameNumber(objScene.ToSec * 1000, _project.Video.Fps)
+            Dim intStartFrame As Integer = Utilities.TimeToFrameNumber(objScene.FromSec * 1000, _project.Video.Fps)
+            Dim intEndFrame As Integer = Utilities.TimeToFrameNumber(objScene.ToSec * 1000, _project.Video.Fps)
 
-            If (intFrameNumber >= intStartFram) And (intFrameNumber <= intEndFram) Then
+            If (intFrameNumber >= intStartFrame) And (intFrameNumber <= intEndFrame) Then
                 Return objScene
             End If
         Next
@@ -429,12 +429,12 @@ Public Class FormMain
                 Dim objFrame As BLL.Frame = formDraw.Frame
                 ' The frame number must fall inside a scene, because that scene supplies the frame's
                 ' SceneId and its name in the overlay.
-                Dim objTargetSene As BLL.Scene = GetCurrentScene(objFrame.FrameNumber)
-                If objTargetSene Is Nothing Then
+                Dim objTargetScene As BLL.Scene = GetCurrentScene(objFrame.FrameNumber)
+                If objTargetScene Is Nothing Then
                     MessageBox.Show("The frame is outside every scene, please add it inside a scene", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
-                objFrame.SceneId = objTargetSene.Id
+                objFrame.SceneId = objTargetScene.Id
 
                 Dim newFrame As New PictureBoxOverlay
                 newFrame.Image = formDraw.Frame.Image
@@ -446,8 +446,7 @@ Public Class FormMain
                 newFrame.ContextMenuStrip = CtxMenuFrame
                 PnlFrames.Controls.Add(newFrame)
                 newFrame.BringToFront()
-                newFrame.Tag = formDraw.Frame
-                newFrame.OverlayText = $"Frame #: {Utilities.FrameNumber2Time(objFrame.FrameNumber, _project.Video.Fps)}{vbCrLf}Scene: {objTargetSene.Name}"
+                newFrame.OverlayText = $"Frame #: {Utilities.FrameNumber2Time(objFrame.FrameNumber, _project.Video.Fps)}{vbCrLf}Scene: {objTargetScene.Name}"
 
 
                 'Raise the edit window
@@ -455,8 +454,8 @@ Public Class FormMain
                 AddHandler newFrame.SelectedFrame, AddressOf ImageFrame_SelectedFrame
 
                 'Add this frame to project object
-                objTargetSene.AddFrame(objFrame)
-                objTargetSene.Frames.Refresh()
+                objTargetScene.AddFrame(objFrame)
+                objTargetScene.Frames.Refresh()
 
 
                 'Sort Controlls
@@ -491,7 +490,6 @@ Public Class FormMain
                 End If
 
                 'Check if the scene has frames assigned out of the border
-                Dim objOriginalScene As BLL.Scene = _project.Scenes.GetSceneByID(_currentScene.Id)
                 ' Every existing frame must lie within the new start and end, both inclusive; the
                 ' first one outside stops the edit with nothing applied.
                 For Each Frame In _currentScene.Frames
@@ -572,18 +570,18 @@ Public Class FormMain
             For i = 0 To _currentScene.Frames.Count - 1
                 Dim objFrame As BLL.Frame = _currentScene.Frames(i)
                 For j = 0 To PnlFrames.Controls.Count - 1
-                    Dim obgCtlFrame As PictureBoxOverlay = PnlFrames.Controls(j)
-                    If obgCtlFrame.Tag.id = objFrame.Id Then
-                        controlsToRemove.Add(obgCtlFrame)
-                        RemoveHandler obgCtlFrame.DoubleClick, AddressOf ImageFrame_DoubleClick
-                        RemoveHandler obgCtlFrame.SelectedFrame, AddressOf ImageFrame_SelectedFrame
+                    Dim objCtlFrame As PictureBoxOverlay = PnlFrames.Controls(j)
+                    If objCtlFrame.Tag.id = objFrame.Id Then
+                        controlsToRemove.Add(objCtlFrame)
+                        RemoveHandler objCtlFrame.DoubleClick, AddressOf ImageFrame_DoubleClick
+                        RemoveHandler objCtlFrame.SelectedFrame, AddressOf ImageFrame_SelectedFrame
                     End If
                 Next
             Next
 
             For i = 0 To controlsToRemove.Count - 1
-                Dim obgCtlFrame As PictureBoxOverlay = controlsToRemove(i)
-                PnlFrames.Controls.Remove(obgCtlFrame)
+                Dim objCtlFrame As PictureBoxOverlay = controlsToRemove(i)
+                PnlFrames.Controls.Remove(objCtlFrame)
             Next
 
             _project.Scenes.RemoveScene(_currentScene)
@@ -605,12 +603,12 @@ Public Class FormMain
         _project.Scenes.UpdateScene(objTargetScene)
 
         For i = 0 To PnlFrames.Controls.Count - 1
-            Dim obgCtlFrame As PictureBoxOverlay = CType(PnlFrames.Controls(i), PictureBoxOverlay)
+            Dim objCtlFrame As PictureBoxOverlay = CType(PnlFrames.Controls(i), PictureBoxOverlay)
             If CType(PnlFrames.Controls(i).Tag, BLL.Frame).Id = _currentFrame.Id Then
                 ' Only the first tile with this frame Id is removed, and the loop exits at once,
                 ' so the shifted indexes are never read.
                 PnlFrames.Controls.RemoveAt(i)
-                RemoveHandler obgCtlFrame.DoubleClick, AddressOf ImageFrame_DoubleClick
+                RemoveHandler objCtlFrame.DoubleClick, AddressOf ImageFrame_DoubleClick
 
                 Exit Sub
 

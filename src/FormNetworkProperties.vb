@@ -209,10 +209,10 @@ Public Class FormNetworkProperties
 
         ' Items are the DashStyle names. The SelectedIndexChanged handlers turn the text back into
         ' a value with Enum.Parse, so the item text must remain the enum name.
-        For Each _dashStyle As DashStyle In System.Enum.GetValues(GetType(DashStyle))
-            Dim _dsDesc = _dashStyle.ToString
-            CmbNodeBorderStyle.Items.Add(_dsDesc)
-            CmbConnectionStyle.Items.Add(_dsDesc)
+        For Each style As DashStyle In System.Enum.GetValues(GetType(DashStyle))
+            Dim styleName = style.ToString
+            CmbNodeBorderStyle.Items.Add(styleName)
+            CmbConnectionStyle.Items.Add(styleName)
             Call Preview()
         Next
 
@@ -239,11 +239,11 @@ Public Class FormNetworkProperties
     End Sub
     '===================================================
     Private Sub BtnNodeFillColor_Click(sender As Object, e As EventArgs) Handles BtnNodeFillColor.Click
-        Using _cdlg As New ColorDialog
-            Dim _cdlgRes = _cdlg.ShowDialog()
+        Using colorDialog As New ColorDialog
+            Dim result = colorDialog.ShowDialog()
 
-            If (_cdlgRes = DialogResult.OK) Then
-                _nodeFillColor = _cdlg.Color
+            If (result = DialogResult.OK) Then
+                _nodeFillColor = colorDialog.Color
                 BtnNodeFillColor.BackColor = _nodeFillColor
                 Preview()
             End If
@@ -252,10 +252,10 @@ Public Class FormNetworkProperties
     '===================================================
 
     Private Sub BtnNodeBorderColor_Click(sender As Object, e As EventArgs) Handles BtnNodeBorderColor.Click
-        Using _cdlg As New ColorDialog With {.Color = _nodeBorderColor}
-            Dim _cdlgRes = _cdlg.ShowDialog()
-            If (_cdlgRes = DialogResult.OK) Then
-                _nodeBorderColor = _cdlg.Color
+        Using colorDialog As New ColorDialog With {.Color = _nodeBorderColor}
+            Dim result = colorDialog.ShowDialog()
+            If (result = DialogResult.OK) Then
+                _nodeBorderColor = colorDialog.Color
                 BtnNodeBorderColor.BackColor = _nodeBorderColor
                 Preview()
             End If
@@ -308,10 +308,10 @@ Public Class FormNetworkProperties
     '===================================================
 
     Private Sub BtnConnectionColor_Click(sender As Object, e As EventArgs) Handles BtnConnectionColor.Click
-        Using _cdlg As New ColorDialog With {.Color = _connectionColor}
-            Dim _cdlgRes = _cdlg.ShowDialog()
-            If (_cdlgRes = DialogResult.OK) Then
-                _connectionColor = _cdlg.Color
+        Using colorDialog As New ColorDialog With {.Color = _connectionColor}
+            Dim result = colorDialog.ShowDialog()
+            If (result = DialogResult.OK) Then
+                _connectionColor = colorDialog.Color
                 sender.BackColor = _connectionColor
                 Preview()
             End If
@@ -324,7 +324,7 @@ Public Class FormNetworkProperties
 
         ' Margin of one tenth of the canvas width, converted to Integer with rounding. For
         ' example, a 364 x 103 canvas gives 36, so the bounds run from (36,36) to (328,67).
-        Dim _ptOffset As Integer = (Canvas.Width * 0.1)
+        Dim offset As Integer = (Canvas.Width * 0.1)
         ' Copy the dialog fields onto the shape so that Shape carries the current choices, even
         ' though only the samples are drawn.
         _objNetwork.FillOpacity = _nodeFillOpacity
@@ -341,24 +341,24 @@ Public Class FormNetworkProperties
 
         ' This only sets the bounds of _objNetwork. The preview below draws sample shapes, not the
         ' network itself.
-        _objNetwork.Apply(New Point(_ptOffset, _ptOffset), New Point(Canvas.Width - _ptOffset, Canvas.Height - _ptOffset))
+        _objNetwork.Apply(New Point(offset, offset), New Point(Canvas.Width - offset, Canvas.Height - offset))
 
         Using g = Graphics.FromImage(Canvas.Image)
             g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             g.Clear(Color.White)
             ' The sample ellipse (20,20)-(120,60) and line (140,40)-(260,40) use fixed pixel
             ' positions chosen to fit the designer size of Canvas.
-            Dim _elip As New ShapeEllipse(_objNetwork.FillColor, _objNetwork.FillOpacity, _objNetwork.BorderColor,
+            Dim sampleEllipse As New ShapeEllipse(_objNetwork.FillColor, _objNetwork.FillOpacity, _objNetwork.BorderColor,
                                           _objNetwork.BorderThickness, _objNetwork.BorderOpacity,
                                           _objNetwork.BorderDashStyle)
-            _elip.Apply(New Point(20, 20), New Point(120, 60))
-            _elip.Draw(g, 1)
+            sampleEllipse.Apply(New Point(20, 20), New Point(120, 60))
+            sampleEllipse.Draw(g, 1)
 
-            Dim _line As New ShapeLine(_objNetwork.ConnectionColor, _objNetwork.ConnectionThickness,
+            Dim sampleLine As New ShapeLine(_objNetwork.ConnectionColor, _objNetwork.ConnectionThickness,
                                        _objNetwork.ConnectionOpacity, LineCapStyle.None, LineCapStyle.None,
                                        _objNetwork.ConnectionStyle)
-            _line.Apply(New Point(140, 40), New Point(260, 40))
-            _line.Draw(g, 1)
+            sampleLine.Apply(New Point(140, 40), New Point(260, 40))
+            sampleLine.Draw(g, 1)
         End Using
         ' Drawing into Canvas.Image does not repaint the PictureBox, so Invalidate is needed to
         ' show the new preview.

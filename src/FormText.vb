@@ -162,10 +162,10 @@ Public Class FormText
     Private Sub InitFonts()
         Dim oInstalledFontCollection As New System.Drawing.Text.InstalledFontCollection()
 
-        For Each font As FontFamily In oInstalledFontCollection.Families()
+        For Each family As FontFamily In oInstalledFontCollection.Families()
             ' Font_Clicked builds a FontFamily from this text, so the item text must stay the
             ' exact family name.
-            BtnFont.DropDownItems.Add(font.Name, Nothing, AddressOf Font_Clicked)
+            BtnFont.DropDownItems.Add(family.Name, Nothing, AddressOf Font_Clicked)
         Next
     End Sub
 
@@ -173,8 +173,8 @@ Public Class FormText
         For Each align As TextAlign In [Enum].GetValues(GetType(TextAlign))
             ' For example, MIDDLE_CENTER becomes "Middle Center". FontAlign_Clicked reverses this
             ' by swapping spaces for underscores and uppercasing.
-            Dim _fontAlign As String = StrConv(align.ToString().Replace("_", " "), VbStrConv.ProperCase)
-            BtnFontAlign.DropDownItems.Add(_fontAlign, Nothing, AddressOf FontAlign_Clicked)
+            Dim fontAlign As String = StrConv(align.ToString().Replace("_", " "), VbStrConv.ProperCase)
+            BtnFontAlign.DropDownItems.Add(fontAlign, Nothing, AddressOf FontAlign_Clicked)
 
         Next
     End Sub

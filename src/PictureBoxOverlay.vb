@@ -29,7 +29,6 @@ Public Class PictureBoxOverlay
 
 	Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
 		MyBase.OnPaint(e)
-		Dim objFrame As BLL.Frame = Me.Tag
 		If _overlay Then
 			Dim opacity As Integer = 128 ' Adjust the opacity level as needed
 			Dim overlayColor As Color = Color.FromArgb(opacity, Color.Yellow)
@@ -41,15 +40,15 @@ Public Class PictureBoxOverlay
 				' The font is 3% of the width, so a 200 px width gives size 6. Widths under 17
 				' would give 0, which Font rejects, so the size is at least 1.
 				Dim fontSize As Integer = Math.Max(1, 0.03 * ClientRectangle.Width)
-				Using fontFamily As New Font("Calibri", fontSize, FontStyle.Italic Or FontStyle.Bold) ' Choose a suitable font
-					Dim textSize = e.Graphics.MeasureString(_strOverlayText, fontFamily)
+				Using overlayFont As New Font("Calibri", fontSize, FontStyle.Italic Or FontStyle.Bold) ' Choose a suitable font
+					Dim textSize = e.Graphics.MeasureString(_strOverlayText, overlayFont)
 
 					' Calculate the coordinates to center the text
 					Dim x As Single = (ClientRectangle.Width - textSize.Width) / 2
 					Dim y As Single = (ClientRectangle.Height - textSize.Height) / 2
 
 					' Draw the text using the calculated coordinates
-					e.Graphics.DrawString(_strOverlayText, fontFamily, Brushes.Black, x, y)
+					e.Graphics.DrawString(_strOverlayText, overlayFont, Brushes.Black, x, y)
 				End Using
 			End If
 		End If

@@ -22,21 +22,21 @@ Public Class Utilities
     ''' hours or more gives three hour digits.
     ''' </summary>
     Public Shared Function FrameNumber2Time(frameNumber As Integer, fps As Single) As String
-        Dim y As Integer = CInt((frameNumber / fps))
+        Dim totalSeconds As Integer = CInt((frameNumber / fps))
 
-        Dim timeHH As Integer = Convert.ToInt32(Math.Floor(y / 3600))
+        Dim timeHH As Integer = Convert.ToInt32(Math.Floor(totalSeconds / 3600))
         Dim strTimeHH As String = timeHH.ToString()
         If strTimeHH.Length = 1 Then
             strTimeHH = "0" & strTimeHH
         End If
 
-        Dim timeMM As Integer = Convert.ToInt32(Math.Floor((y Mod 3600) / 60))
+        Dim timeMM As Integer = Convert.ToInt32(Math.Floor((totalSeconds Mod 3600) / 60))
         Dim strTimeMM As String = timeMM.ToString()
         If strTimeMM.Length = 1 Then
             strTimeMM = "0" & strTimeMM
         End If
 
-        Dim timeSS As Integer = Convert.ToInt32((y Mod 60))
+        Dim timeSS As Integer = Convert.ToInt32((totalSeconds Mod 60))
         Dim strTimeSS As String = timeSS.ToString()
         If strTimeSS.Length = 1 Then
             strTimeSS = "0" & strTimeSS
@@ -68,15 +68,15 @@ Public Class Utilities
     ''' The rectangle selects the whole resized image as source, drawn at the origin; the caller's
     ''' bitmap is not replaced.
     ''' </summary>
-    Public Shared Sub DrawImage2FloatRectF(g As Graphics, _bgImage As Bitmap)
-        _bgImage = ResizeImage(_bgImage, 1002, 565)
+    Public Shared Sub DrawImage2FloatRectF(g As Graphics, bgImage As Bitmap)
+        bgImage = ResizeImage(bgImage, 1002, 565)
         Dim x As Single = 0
         Dim y As Single = 0
         Dim destRect = New RectangleF(0, 0, 1002, 565)
         Dim units = GraphicsUnit.Pixel
-        g.DrawImage(_bgImage, x, y, destRect, units)
+        g.DrawImage(bgImage, x, y, destRect, units)
         ' Only the resized copy is let go here.
-        _bgImage.Dispose()
+        bgImage.Dispose()
     End Sub
 
     ''' <summary>
