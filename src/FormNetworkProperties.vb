@@ -386,10 +386,10 @@ Public Class FormNetworkProperties
         ' Non-numeric text, or a number past the Integer range, keeps the previous value. IsNumeric
         ' accepts decimals, and assigning to Integer rounds half to even, so "2.5" stores 2 and
         ' "3.5" stores 4.
-        If IsNumeric(TxtStartTime.Text) AndAlso Math.Abs(CDbl(TxtStartTime.Text)) < Integer.MaxValue Then
+        If Utilities.FitsInteger(TxtStartTime.Text) Then
             _startTime = TxtStartTime.Text
         End If
-        If IsNumeric(TxtEndTime.Text) AndAlso Math.Abs(CDbl(TxtEndTime.Text)) < Integer.MaxValue Then
+        If Utilities.FitsInteger(TxtEndTime.Text) Then
             _endTime = TxtEndTime.Text
         End If
 

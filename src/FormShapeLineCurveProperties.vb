@@ -262,11 +262,11 @@ Public Class FormShapeLineCurveProperties
     ''' A decimal is rounded to even on assignment, so "2.5" gives 2 and "3.5" gives 4.
     ''' </summary>
     Private Sub TxtStartTime_TextChanged(sender As Object, e As EventArgs) Handles TxtEndTime.TextChanged, TxtStartTime.TextChanged
-        If IsNumeric(TxtStartTime.Text) AndAlso Math.Abs(CDbl(TxtStartTime.Text)) < Integer.MaxValue Then
+        If Utilities.FitsInteger(TxtStartTime.Text) Then
             _startTime = TxtStartTime.Text
         End If
 
-        If IsNumeric(TxtEndTime.Text) AndAlso Math.Abs(CDbl(TxtEndTime.Text)) < Integer.MaxValue Then
+        If Utilities.FitsInteger(TxtEndTime.Text) Then
             _endTime = TxtEndTime.Text
         End If
 

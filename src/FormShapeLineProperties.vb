@@ -227,11 +227,11 @@ Public Class FormShapeLineProperties
     ''' last parsed value, so the check compares against it. CInt rounds, e.g. "2.5" gives 2.
     ''' </summary>
     Private Sub TxtStartTime_TextChanged(sender As Object, e As EventArgs) Handles TxtStartTime.TextChanged, TxtEndTime.TextChanged
-        If IsNumeric(TxtStartTime.Text) AndAlso Math.Abs(CDbl(TxtStartTime.Text)) < Integer.MaxValue Then
+        If Utilities.FitsInteger(TxtStartTime.Text) Then
             _startTime = CInt(TxtStartTime.Text)
         End If
 
-        If IsNumeric(TxtEndTime.Text) AndAlso Math.Abs(CDbl(TxtEndTime.Text)) < Integer.MaxValue Then
+        If Utilities.FitsInteger(TxtEndTime.Text) Then
             _endTime = CInt(TxtEndTime.Text)
         End If
 

@@ -288,11 +288,11 @@ Public Class FormShapeProperties
 
         ' Text that is not numeric, or a number past the Integer range, keeps the last valid value.
         ' CInt rounds, so "2.5" becomes 2.
-        If IsNumeric(TxtStartTime.Text) AndAlso Math.Abs(CDbl(TxtStartTime.Text)) < Integer.MaxValue Then
+        If Utilities.FitsInteger(TxtStartTime.Text) Then
             _startTime = CInt(TxtStartTime.Text)
         End If
 
-        If IsNumeric(TxtEndTime.Text) AndAlso Math.Abs(CDbl(TxtEndTime.Text)) < Integer.MaxValue Then
+        If Utilities.FitsInteger(TxtEndTime.Text) Then
             _endTime = CInt(TxtEndTime.Text)
         End If
 

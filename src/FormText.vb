@@ -228,7 +228,7 @@ Public Class FormText
         ' Cancel returns an empty string, which fails IsNumeric and keeps the size, as does a size
         ' that is not above 0 or is past the Integer range. A decimal like "10.5" is rounded to an
         ' Integer (10).
-        If IsNumeric(fontSize) AndAlso CDbl(fontSize) > 0 AndAlso CDbl(fontSize) < Integer.MaxValue Then
+        If Utilities.FitsInteger(fontSize) AndAlso CDbl(fontSize) > 0 Then
             _currentFontSize = fontSize
         End If
         UpdateUI()

@@ -222,6 +222,14 @@ Public Class Utilities
     End Function
 
     ''' <summary>
+    ''' True for numeric text whose size stays under Integer.MaxValue, so that assigning it to an
+    ''' Integer cannot overflow. Decimals pass, and the assignment rounds them.
+    ''' </summary>
+    Public Shared Function FitsInteger(text As String) As Boolean
+        Return IsNumeric(text) AndAlso Math.Abs(CDbl(text)) < Integer.MaxValue
+    End Function
+
+    ''' <summary>
     ''' Parts are stripped of spaces and padded, so "1: 2:3" becomes "01:02:03". The TryParseExact
     ''' result is ignored, so unparseable input returns TimeSpan.Zero. hh accepts only 0 to 23.
     ''' </summary>
